@@ -12,7 +12,7 @@ Public Class MachineCenter
     Public RecordId As Integer
 
     <Runtime.Serialization.DataMember(IsRequired:=True, Order:=1)>
-    Public CenterName As String
+    Public MachineCenter As String
 
     ''' <summary>
     ''' The flags are independent of each other, and no combination is checked here.
@@ -65,10 +65,10 @@ Public Class MachineCenter
 
     ''' <summary>
     ''' RecordId is not set here, so it stays 0 until assigned. The MachineCenter argument
-    ''' becomes CenterName.
+    ''' becomes the MachineCenter field, the name every caller reads.
     ''' </summary>
     Public Sub New(MachineCenter As String, MachineIDRequired As Boolean, RunNumberRequired As Boolean, StartTimeRequired As Boolean, EndTimeRequired As Boolean, ThicknessRequired As Boolean, SpeciesRequired As Boolean, GradeRequired As Boolean, InputQuantityUnit As String, OutputQuantityUnit As String, GlueUpRatioRequired As Boolean, OutputProductRequired As Boolean, YieldRequired As Boolean, Comment As String)
-        Me.CenterName = MachineCenter
+        Me.MachineCenter = MachineCenter
         Me.MachineIDRequired = MachineIDRequired
         Me.RunNumberRequired = RunNumberRequired
         Me.StartTimeRequired = StartTimeRequired
