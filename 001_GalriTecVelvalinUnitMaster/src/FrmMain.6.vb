@@ -283,18 +283,18 @@ Partial Public Class FrmMain
             End If
         End If
     End Sub
-    Private Sub PopulateTree(list As List(Of UnitMaster))
+    Private Sub PopulateTree(list As List(Of RenleTro.Velvalin.Core.UnitMaster))
         treeUnitRelationships.Nodes.Clear()
 
         ' Groups records by inbound unit so each unit's outgoing links come from one lookup.
         ' The string keys are converted to Long on the way in.
-        Dim connectionsDictionary As New Dictionary(Of Long, List(Of UnitMaster))
+        Dim connectionsDictionary As New Dictionary(Of Long, List(Of RenleTro.Velvalin.Core.UnitMaster))
 
         For Each record In list
             Dim inboundUnitNum As Long = record.InboundUnit
             Dim inboundUnitString As String = inboundUnitNum.ToString()
             If Not connectionsDictionary.ContainsKey(inboundUnitString)
-                connectionsDictionary(inboundUnitString) = New List(Of UnitMaster)
+                connectionsDictionary(inboundUnitString) = New List(Of RenleTro.Velvalin.Core.UnitMaster)
             End If
             connectionsDictionary(inboundUnitString).Add(record)
         Next
@@ -312,7 +312,7 @@ Partial Public Class FrmMain
         Next
     End Sub
 
-    Private Sub AddChildNodes(parentNode As TreeNode, unitNumber As Long, connectionsDictionary As Dictionary(Of Long, List(Of UnitMaster)), visited As HashSet(Of Long))
+    Private Sub AddChildNodes(parentNode As TreeNode, unitNumber As Long, connectionsDictionary As Dictionary(Of Long, List(Of RenleTro.Velvalin.Core.UnitMaster)), visited As HashSet(Of Long))
         If connectionsDictionary.ContainsKey(unitNumber)
             For Each unitConnection In connectionsDictionary(unitNumber)
 

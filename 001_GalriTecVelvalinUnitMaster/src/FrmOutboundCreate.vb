@@ -10,6 +10,28 @@ Public Class FrmOutboundCreate
     Private OpSelect As ProductionRunMaster
     Private BoardCount As Integer
 
+    ''' <summary>
+    ''' Row 0 takes the input amount in the machine center's input unit; the rows after it hold the
+    ''' parent's current values, which btnCreate_Click copies back.
+    ''' </summary>
+    Public Sub New(parent As FrmMain, machineCenter As MachineCenter, productionRun As ProductionRunMaster, boardCount As Integer)
+        InitializeComponent()
+        Me.ParentForm = parent
+        Me.MachineCenter = machineCenter
+        Me.OpSelect = productionRun
+        Me.BoardCount = boardCount
+        lblMachineCenter.Text = machineCenter.MachineCenter
+        dgvInputs.Rows.Add(machineCenter.InputQuantityUnit, "0")
+        If machineCenter.ThicknessRequired Then dgvInputs.Rows.Add("Thickness", If(parent.mThickness, ""))
+        If machineCenter.SpeciesRequired Then dgvInputs.Rows.Add("Species", If(parent.mSpecies, ""))
+        If machineCenter.GradeRequired Then dgvInputs.Rows.Add("Grade", If(parent.mGrade, ""))
+        If machineCenter.GlueUpRatioRequired Then dgvInputs.Rows.Add("Glue-Up Ratio", If(parent.mGlueUpRatio, ""))
+        dgvInputs.Rows.Add("Width", If(parent.mWidth, ""))
+        dgvInputs.Rows.Add("Vendor", If(parent.mVendor, ""))
+        dgvInputs.Rows.Add("Work Center", If(parent.mWorkCenter, ""))
+        dgvInputs.Rows.Add("Counted By", If(parent.mCountedBy, ""))
+    End Sub
+
     Private Sub btnCreate_Click(sender As Object, e As EventArgs) Handles btnCreate.Click
 
         ' Copies the grid values into the parent form by row label. This must run before the

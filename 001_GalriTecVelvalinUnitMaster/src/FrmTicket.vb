@@ -4,6 +4,24 @@ Public Class FrmTicket
     ''' </summary>
     Public mVelvalinLabel As RenleTro.Velvalin.Core.VelvalinLabel
 
+    ''' <summary>
+    ''' Shows the label; canEdit is True for a ticket fetched from the Core, whose fields the Edit
+    ''' button opens in the grid, in the save loop's row order.
+    ''' </summary>
+    Public Sub New(label As RenleTro.Velvalin.Core.VelvalinLabel, canEdit As Boolean)
+        InitializeComponent()
+        mVelvalinLabel = label
+        lblTicketNum.Text = "Ticket Number: " & label.LabelNum
+        lblText.Text = SummaryText()
+        Dim fields = {"Item Code", label.ItemCode, "Product Size", label.ProductSize, "LF", label.LF, "BF", label.BF, "PC", label.PC,
+            "Lengths", label.Lengths, "Type", label.Type, "Vendor", label.Vendor, "Work Center", label.WorkCenter,
+            "Counted By", label.CountedBy, "Date", label.DateField}
+        For i = 0 To fields.Length - 1 Step 2
+            dgvTicketEdit.Rows.Add(fields(i), If(fields(i + 1), ""))
+        Next
+        btnEdit.Visible = canEdit
+    End Sub
+
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Setting DialogResult closes a modally shown form and reports OK to the caller.
         DialogResult = DialogResult.OK
@@ -114,9 +132,14 @@ Public Class FrmTicket
             XtraTabControl1.SelectedTabPage = XtraTabPage1
             Button1.Visible = True
             btnEdit.Text = "Edit"
-            ' The summary is rebuilt only here, after a save. Its captions differ from the
+            ' The summary is rebuilt after a save, as the form first shows it. Its captions differ from the
             ' property names, for example "Length" for Lengths and "CntBy" for CountedBy.
-            lblText.Text = "ItemCode: " + mVelvalinLabel.ItemCode +
+            lblText.Text = SummaryText()
+        End If
+    End Sub
+
+    Private Function SummaryText() As String
+            Return "ItemCode: " + mVelvalinLabel.ItemCode +
                 vbNewLine + "ProductSize: " + mVelvalinLabel.ProductSize +
                     vbNewLine + "LF: " + mVelvalinLabel.LF +
                     vbNewLine + "BF: " + mVelvalinLabel.BF +
@@ -127,8 +150,7 @@ Public Class FrmTicket
                     vbNewLine + "WorkCntr: " + mVelvalinLabel.WorkCenter +
                     vbNewLine + "CntBy: " + mVelvalinLabel.CountedBy +
                     vbNewLine + "Date: " + mVelvalinLabel.DateField
-        End If
-    End Sub
+    End Function
 
     Private Sub dgvTicketEdit_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles dgvTicketEdit.CellBeginEdit
         Dim cell As DataGridViewCell = dgvTicketEdit.Rows(e.RowIndex).Cells(e.ColumnIndex)

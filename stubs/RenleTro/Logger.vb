@@ -51,7 +51,7 @@ Namespace RenleTro.Logger
         ''' Formats the message; arguments that the format has no place for follow it.
         ''' </summary>
         Public Shared Sub LogMsg(level As LogLevel, format As String, ParamArray args As Object())
-            Dim message = If(format.Contains("{"), String.Format(format, args), String.Join(" ", {format}.Concat(args)).Trim())
+            Dim message = If(format.Contains("{"), String.Format(format, args), String.Join(" ", New Object() {format}.Concat(args)).Trim())
             SyncLock _loggers
                 For Each fileLogger In _loggers
                     fileLogger.Write(level, message)
