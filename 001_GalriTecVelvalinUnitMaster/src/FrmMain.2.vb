@@ -43,6 +43,9 @@ Partial Public Class FrmMain
             'set system state
             SetState(SysState.Startup)
 
+            If Not EventLog.SourceExists(EVENTLOGGER_SOURCE) Then EventLog.CreateEventSource(EVENTLOGGER_SOURCE, EVENTLOGGER_LOGNAME)
+            elog = New EventLog(EVENTLOGGER_LOGNAME) With {.Source = EVENTLOGGER_SOURCE}
+
         Catch ex As Exception
             ' The exception is logged and swallowed, so the window still opens in whatever state
             ' was reached.

@@ -212,7 +212,7 @@ Partial Public Class FrmMain
       Close()
    End Sub
 
-   Private Sub OnStatusTimerTick(sender As Object, e As EventArgs)
+   Private Sub OnStatusTimerTick(sender As Object, e As EventArgs) Handles tmrMonitor.Tick
       Try
 
          RefreshBarcodeStatus()

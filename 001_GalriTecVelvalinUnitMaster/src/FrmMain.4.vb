@@ -102,6 +102,8 @@ Partial Public Class FrmMain
 
             Else
 
+                UpdatePrinterStatusLabel(ctrlState)
+
                 ' Serial number and MAC are read only once the printer is idle or printing, that
                 ' is, once it has answered. The core connection is made again on every such status
                 ' change.

@@ -112,6 +112,7 @@ Partial Public Class FrmMain
         OutboundCount = 0
         TabControlMain.SelectedTabPage = tbpInboundOutbound
         btnStartProductionRun.Visible = False
+        checkIfProdRunWasExitedWithInbounds()
     End Sub
 
     Private Sub OnStartProductionRunClick(ByVal b As Object, ByVal c As EventArgs) Handles btnStartProductionRun.Click
@@ -176,7 +177,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub OnInboundTicketDoubleClick(ByVal b As Object, ByVal c As TileItemEventArgs)
+    Private Sub OnInboundTicketDoubleClick(ByVal b As Object, ByVal c As TileItemEventArgs) Handles tcInbound.ItemDoubleClick
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 
@@ -220,7 +221,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub OnOutboundTileClick(ByVal b As Object, ByVal c As TileItemEventArgs)
+    Private Sub OnOutboundTileClick(ByVal b As Object, ByVal c As TileItemEventArgs) Handles tcOutbound.ItemClick
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 

@@ -18,6 +18,7 @@ Partial Class FrmMain
         Me.lblLastTagTitle = New System.Windows.Forms.Label()
         Me.lblLastTagInfo = New System.Windows.Forms.Label()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me._components)
+        Me.tmrMonitor = New System.Windows.Forms.Timer(Me._components)
         Me.lblPrinterStatus = New System.Windows.Forms.Label()
         Me.lblBarcodeStatus = New System.Windows.Forms.Label()
         Me.lblInboundUnits = New System.Windows.Forms.Label()
@@ -135,6 +136,11 @@ Partial Class FrmMain
         Me.lblLastTagInfo.Tag = ""
         Me.lblLastTagInfo.TextAlign = System.Drawing.ContentAlignment.TopRight
         Me.lblLastTagInfo.Visible = False
+        '
+        'tmrMonitor
+        '
+        Me.tmrMonitor.Enabled = True
+        Me.tmrMonitor.Interval = 2000
         '
         'lblPrinterStatus
         '
@@ -733,6 +739,7 @@ Partial Class FrmMain
     Friend WithEvents lblLastTagTitle As Label
     Friend WithEvents lblLastTagInfo As Label
     Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents tmrMonitor As Timer
     Friend WithEvents lblPrinterStatus As Label
     Friend WithEvents lblEPCUnitNum As Label
     Friend WithEvents lblBarcodeStatus As Label

@@ -60,7 +60,7 @@ Partial Public Class FrmMain
     Public InboundCount As Integer
     Public OutboundCount As Integer
 
-    Public PrintQueue As List(Of VelvalinLabel)
+    Public PrintQueue As New List(Of VelvalinLabel)
 
     Private mClient As CoreClientControl
     Public mCoreConnected As Boolean

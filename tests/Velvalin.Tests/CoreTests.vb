@@ -42,11 +42,8 @@ Public Class CoreHost
     End Sub
 End Class
 
+<Collection("Stand-ins")>
 Public Class CoreTests
-    Implements IClassFixture(Of CoreHost)
-
-    Public Sub New(host As CoreHost)
-    End Sub
 
     <Fact>
     Public Sub ConnectsAndAuthenticatesAndRefusesAWrongKey()
