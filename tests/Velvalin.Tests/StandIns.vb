@@ -23,6 +23,7 @@ Public Class StandIns
         App.Configuration.Printer_IP_Address = "127.0.0.1"
         App.Configuration.InboundList = ""
         App.Configuration.BarcodeRepeaterEnabled = False
+        IO.File.Delete("labels.zpl")
         StartDevices()
     End Sub
 
