@@ -72,7 +72,11 @@ Public Class CoreClientControl
             ' Close on a duplex session may block, so it gets a short timeout and Abort after it.
             CType(client, ICommunicationObject).Close(TimeSpan.FromMilliseconds(Math.Max(ms, 500)))
         Catch ex As Exception
-            client.Abort()
+            ' A client whose open failed throws again on Abort under Mono; it is dropped all the same.
+            Try
+                client.Abort()
+            Catch abortEx As Exception
+            End Try
         End Try
     End Sub
 

@@ -127,11 +127,7 @@ Public Class CoreService
     End Function
 
     Public Function UnitMaster_Insert(AuthToken As String, pUnitMaster As UnitMaster) As CoreResponse Implements ICoreService.UnitMaster_Insert
-        Return WithSession(AuthToken, Function(s)
-                                          pUnitMaster.RecId = _data.UnitMasters.Select(Function(u) u.RecId).DefaultIfEmpty(0).Max() + 1
-                                          _data.UnitMasters.Add(pUnitMaster)
-                                          Return New CoreResponse()
-                                      End Function)
+        Return Insert(AuthToken, _data.UnitMasters, pUnitMaster, Function(u) u.RecId, Sub(u, id) u.RecId = id)
     End Function
 
     Public Function UnitMaster_Update(AuthToken As String, pUnitMaster As UnitMaster) As CoreResponse Implements ICoreService.UnitMaster_Update
@@ -155,11 +151,7 @@ Public Class CoreService
     End Function
 
     Public Function ProductionRunMaster_Insert(AuthToken As String, pProductionRunMaster As ProductionRunMaster) As CoreResponse Implements ICoreService.ProductionRunMaster_Insert
-        Return WithSession(AuthToken, Function(s)
-                                          pProductionRunMaster.RecordId = _data.ProductionRuns.Select(Function(p) p.RecordId).DefaultIfEmpty(0).Max() + 1
-                                          _data.ProductionRuns.Add(pProductionRunMaster)
-                                          Return New CoreResponse()
-                                      End Function)
+        Return Insert(AuthToken, _data.ProductionRuns, pProductionRunMaster, Function(p) p.RecordId, Sub(p, id) p.RecordId = id)
     End Function
 
     Public Function ProductionRunMaster_Update(AuthToken As String, pProductionRunMaster As ProductionRunMaster) As CoreResponse Implements ICoreService.ProductionRunMaster_Update
@@ -185,11 +177,7 @@ Public Class CoreService
     End Function
 
     Public Function TableMaster_Insert(AuthToken As String, pTableMaster As TableMaster) As CoreResponse Implements ICoreService.TableMaster_Insert
-        Return WithSession(AuthToken, Function(s)
-                                          pTableMaster.RecordId = _data.TableMasters.Select(Function(t) t.RecordId).DefaultIfEmpty(0).Max() + 1
-                                          _data.TableMasters.Add(pTableMaster)
-                                          Return New CoreResponse()
-                                      End Function)
+        Return Insert(AuthToken, _data.TableMasters, pTableMaster, Function(t) t.RecordId, Sub(t, id) t.RecordId = CInt(id))
     End Function
 
     Public Function TableMaster_Update(AuthToken As String, pTableMaster As TableMaster) As CoreResponse Implements ICoreService.TableMaster_Update
@@ -210,6 +198,17 @@ Public Class CoreService
 
     Public Function TableMaster_GetAll(AuthToken As String) As CoreTableMasterResponse Implements ICoreService.TableMaster_GetAll
         Return TableMasters(AuthToken, Function(t) True)
+    End Function
+
+    ''' <summary>
+    ''' Adds the record with the next free id.
+    ''' </summary>
+    Private Function Insert(Of T)(AuthToken As String, list As List(Of T), item As T, id As Func(Of T, Long), setId As Action(Of T, Long)) As CoreResponse
+        Return WithSession(AuthToken, Function(s)
+                                          setId(item, list.Select(id).DefaultIfEmpty(0).Max() + 1)
+                                          list.Add(item)
+                                          Return New CoreResponse()
+                                      End Function)
     End Function
 
     Private Shared Function Replace(Of T)(list As List(Of T), match As Predicate(Of T), item As T) As CoreResponse

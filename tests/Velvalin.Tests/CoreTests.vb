@@ -22,8 +22,8 @@ Public Class CoreHost
     ''' Starts a CoreClientControl and waits for its AuthenticationChanged; statuses gets each
     ''' ConnectionStatusChanged payload.
     ''' </summary>
-    Public Shared Function Connect(key As String, ByRef auth As CoreAuthResponse, Optional statuses As List(Of Boolean) = Nothing) As CoreClientControl
-        Dim control As New CoreClientControl("VelvalinCore", key)
+    Public Shared Function Connect(key As String, ByRef auth As CoreAuthResponse, Optional statuses As List(Of Boolean) = Nothing, Optional endpoint As String = "VelvalinCore") As CoreClientControl
+        Dim control As New CoreClientControl(endpoint, key)
         Dim done As New ManualResetEventSlim()
         Dim received As CoreAuthResponse = Nothing
         AddHandler control.ConnectionStatusChanged, Sub(sender, connected) statuses?.Add(connected)
@@ -154,7 +154,11 @@ Public Class CoreTests
 
     <Fact>
     Public Sub ACallWithNoServiceGivesASocketFault()
-        Dim control As New CoreClientControl("VelvalinCore", CoreHost.Key)
+        Dim auth As CoreAuthResponse = Nothing
+        Dim statuses As New List(Of Boolean)
+        Dim control = CoreHost.Connect(CoreHost.Key, auth, statuses, "NoCore")
+        Assert.Equal({False}, statuses)
+        Assert.Null(auth)
         Dim response As CoreMachineCenterResponse = Nothing
         Assert.False(control.MachineCenterInfo_GetAll(response))
         Assert.Equal(ErrorCode.SocketFault, response.ErrCode)
