@@ -45,6 +45,11 @@ End Class
 <Collection("Stand-ins")>
 Public Class CoreTests
 
+    Private Shared Function Connected() As CoreClientControl
+        Dim auth As CoreAuthResponse = Nothing
+        Return CoreHost.Connect(CoreHost.Key, auth)
+    End Function
+
     <Fact>
     Public Sub ConnectsAndAuthenticatesAndRefusesAWrongKey()
         Dim auth As CoreAuthResponse = Nothing
@@ -77,8 +82,7 @@ Public Class CoreTests
 
     <Fact>
     Public Sub ListsMachineCenters()
-        Dim auth As CoreAuthResponse = Nothing
-        Dim control = CoreHost.Connect(CoreHost.Key, auth)
+        Dim control = Connected()
         Dim response As CoreMachineCenterResponse = Nothing
         Assert.True(control.MachineCenterInfo_GetAll(response))
         Assert.Equal({"Rip", "Scan", "Glue"}, response.MachineCenterList.Select(Function(m) m.MachineCenter))
@@ -87,8 +91,7 @@ Public Class CoreTests
 
     <Fact>
     Public Sub InsertsAndLooksUpUnitMasters()
-        Dim auth As CoreAuthResponse = Nothing
-        Dim control = CoreHost.Connect(CoreHost.Key, auth)
+        Dim control = Connected()
         Dim inserted As CoreResponse = Nothing
         Dim unit As New UnitMaster("077", 55501, 55502, 0, "JD", 0, "BF", "", 0, "Rip", "", "")
         Assert.True(control.UnitMaster_Insert(unit, inserted))
@@ -108,8 +111,7 @@ Public Class CoreTests
 
     <Fact>
     Public Sub InsertsFindsAndClosesAProductionRun()
-        Dim auth As CoreAuthResponse = Nothing
-        Dim control = CoreHost.Connect(CoreHost.Key, auth)
+        Dim control = Connected()
         Dim run As New ProductionRunMaster("090", "M9", "Rip", Now, Nothing, "Open", "0", "", 0, "BF", "", Now)
         Dim response As CoreResponse = Nothing
         Assert.True(control.ProductionRunMaster_Insert(run, response))
@@ -131,8 +133,7 @@ Public Class CoreTests
 
     <Fact>
     Public Sub LogsTicketsAndRefusesARepeatedNumber()
-        Dim auth As CoreAuthResponse = Nothing
-        Dim control = CoreHost.Connect(CoreHost.Key, auth)
+        Dim control = Connected()
         Dim response As CoreTicketLogResponse = Nothing
         Assert.False(control.TicketLog_GetHighestLabelNum("Sideways", response))
         Assert.Equal(ErrorCode.NoItemsFoundInQuery, response.ErrCode)
