@@ -348,7 +348,6 @@ Partial Public Class FrmMain
                                             ' the insert, so a failed insert is not treated as
                                             ' scanned.
                                             _unitMasters.Add(um)
-                                            SetState(SysState.Processing)
 
                                             AddInboundTile(value, "")
 

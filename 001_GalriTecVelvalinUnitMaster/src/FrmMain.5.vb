@@ -411,23 +411,23 @@ Partial Public Class FrmMain
             ' four slots, plus a trailing space.
             Select Case VelvalinLabel.Type
                 Case "BF"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4}^FS"
                 Case "LF"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {6}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {3}^FS"
                 Case "PC"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {7}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5}^FS"
                 Case "Lengths"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {8}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {6}^FS"
                 Case "HDWP"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5} / {6}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4} / {3}^FS"
                 Case "RDC-PC"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5} / {6} / {7}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4} / {3} / {5}^FS"
                 Case "RDC-Lengths"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5} / {6} / {7} / {8}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4} / {3} / {5} / {6}^FS"
                 Case "Base"
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5} {6} {7} {8}^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4} {3} {5} {6}^FS"
                 Case Else
-                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {5} {6} {7} {8} ^FS"
+                    build += "^FT40,108^A0N,69,79^FH\^FD{11} {4} {3} {5} {6} ^FS"
             End Select
 
             build += "^FT620,1498^A0I,46,31^FH\^FD{9}/{10}^FS" &

@@ -37,9 +37,9 @@ Public Class UnitMasterJobTests
     ''' The program connects the Core again whenever the printer goes idle or prints: waits until the
     ''' newest connection is authenticated.
     ''' </summary>
-    Private Sub WaitForCore()
+    Private Sub WaitForCore(Optional form As FrmMain = Nothing)
         Ui.WaitUntil(Function()
-                         Dim engine = Field(_form, "LCEngine")
+                         Dim engine = Field(If(form, _form), "LCEngine")
                          Return engine IsNot Nothing AndAlso Field(engine, "_authToken") IsNot Nothing
                      End Function)
     End Sub
@@ -263,19 +263,44 @@ Public Class UnitMasterJobTests
     End Sub
 
     <Fact>
+    Public Sub ScansDuringARunKeepEveryUnitOfTheRun()
+        Dim form = StartMainForm()
+        Dim rip = CType(Field(form, "_machineCenters"), List(Of MachineCenter)).First(Function(m) m.MachineCenter = "Rip")
+        GetType(FrmMain).GetField("_currentMachineCenter", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, rip)
+        GetType(FrmMain).GetField("_currentProductionRun", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form, New ProductionRunMaster With {.ProdRun = "042"})
+        Run(Sub() CallPrivate(form, "SetState", FrmMain.SysState.Processing))
+        WaitForCore(form)
+        Run(Sub() CallPrivate(form, "ProcessScannedUnit", "10001"))
+        WaitForCore(form)
+        Post(Sub() CallPrivate(form, "ProcessScannedUnit", "55555"))
+        Dim input = WaitForForm(Of FrmInput)()
+        Run(Sub() input.AcceptButton.PerformClick())
+        Ui.WaitUntil(Function() form.lblPrevScanUnit.Text.EndsWith("55555"))
+        Assert.Equal({10001L, 55555L}, CType(Field(form, "_unitMasters"), List(Of UnitMaster)).Select(Function(u) u.InboundUnit))
+        Assert.Equal(2, Run(Function() form.tgInbound.Items.Count))
+        Assert.Equal("Inbound Units (2)", Run(Function() form.lblInboundUnits.Text))
+        WaitForCore(form)
+        Dim found As New CoreUnitMasterResponse
+        CType(Field(form, "LCEngine"), CoreClientControl).UnitMaster_GetByInboundAndOutboundUnit(55555, 55555, found)
+        Assert.Equal("042", found.UnitMasterList.Single().ProdRun)
+        Run(Sub() form.Close())
+        App.Configuration.InboundList = ""
+    End Sub
+
+    <Fact>
     Public Sub LabelFormatsFollowTheTypeAndEscapeZplCharacters()
         Dim label As New VelvalinLabel("10002", "Oak^4~4", "4/4", "120", "80", "12", "10", "BF", "Hill", "Rip", "JD", "12/01/2026", "Outbound", "Rip", "M1")
         Dim zpl = _form.BuildVelvalinLabel(label)
         Assert.Contains("^FH\^FDOak.4.4^FS", zpl)
-        Assert.Contains("^FDBF 12^FS", zpl)
+        Assert.Contains("^FDBF 80^FS", zpl)
         Assert.DoesNotContain("^FT480,660", zpl)
         label.ItemCode = "Oak SPLITS"
         label.Type = "RDC-PC"
         zpl = _form.BuildVelvalinLabel(label)
         Assert.Contains("^FT480,660^A0I,56,32^FH\^FD80^FS", zpl)
-        Assert.Contains("^FDRDC-PC 12 / 10 / Hill^FS", zpl)
+        Assert.Contains("^FDRDC-PC 80 / 120 / 12^FS", zpl)
         label.Type = "Other"
-        Assert.Contains("^FDOther 12 10 Hill Rip ^FS", _form.BuildVelvalinLabel(label))
+        Assert.Contains("^FDOther 80 120 12 10 ^FS", _form.BuildVelvalinLabel(label))
         label.ItemCode = Nothing
         Assert.Null(_form.BuildVelvalinLabel(label))
     End Sub
