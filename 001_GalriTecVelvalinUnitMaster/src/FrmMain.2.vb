@@ -97,7 +97,7 @@ Partial Public Class FrmMain
 
         ' Only instances with an empty main window title are killed. Ones showing a window are
         ' left running.
-        Dim processes = Diagnostics.Process.GetProcessesByName("printTimer.exe")
+        Dim processes = Diagnostics.Process.GetProcessesByName("printTimer")
         For Each p2 As Diagnostics.Process In processes
             Dim t As String = p2.MainWindowTitle
             If t = "" Then

@@ -121,6 +121,7 @@ Partial Public Class FrmMain
             LCEngine.MachineCenterInfo_GetAll(response)
             If response IsNot Nothing AndAlso Not response.IsError AndAlso response.MachineCenterList.Count > 0 Then
                ' A blank first entry lets the output process be left unselected.
+               cbOutputProcess.Items.Clear()
                cbOutputProcess.Items.Add("")
                For Each item In response.MachineCenterList
                   cbOutputProcess.Items.Add(item.MachineCenter)
@@ -299,12 +300,13 @@ Partial Public Class FrmMain
 
    Private Function PingHost(ByVal host As String) As Boolean
       Try
-         Dim pingSender As New Ping()
-         ' Waits up to 5000 ms. Any status other than Success counts as unreachable.
-         If pingSender.Send(host.Trim(), 5000).Status = IPStatus.Success Then
-            Return True
-         End If
-         Return False
+         Using pingSender As New Ping()
+            ' Waits up to 5000 ms. Any status other than Success counts as unreachable.
+            If pingSender.Send(host.Trim(), 5000).Status = IPStatus.Success Then
+               Return True
+            End If
+            Return False
+         End Using
       Catch ex As Exception
          ' A ping exception is shown to the operator and then treated as unreachable.
          BigMessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))

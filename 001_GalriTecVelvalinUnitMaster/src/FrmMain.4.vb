@@ -56,11 +56,10 @@ Partial Public Class FrmMain
 
             If _printerControl IsNot Nothing Then _printerControl.ShutdownWithWait(2000)
 
-            ' Blocks, polling every 500 ms, until the control reports it has shut down. If it
-            ' never does, this loop does not return.
-            While _printerControl IsNot Nothing AndAlso _printerControl.WaitForShutdown(2500) = False
+            ' Waits once more, up to 2.5 s plus 500 ms, for the control to report it has shut down.
+            If _printerControl IsNot Nothing AndAlso _printerControl.WaitForShutdown(2500) = False Then
                 Threading.Thread.Sleep(500)
-            End While
+            End If
 
             ' Last forced stop in case the control still reports running after the waits.
             If _printerControl IsNot Nothing AndAlso _printerControl.IsRunning = True Then _printerControl.Shutdown()
@@ -308,10 +307,11 @@ Partial Public Class FrmMain
                 ' nothing below runs for that value.
                 For Each item As RenleTro.Velvalin.Core.UnitMaster In _unitMasters
                     ' A unit counts as already scanned only when both its inbound and outbound
-                    ' numbers equal the value. The message does not end the method, so the server
-                    ' lookup below still runs.
+                    ' numbers equal the value. The message ends the method, so the unit is not
+                    ' looked up or cached again.
                     If item.InboundUnit = CDbl(value) And item.OutboundUnit = CDbl(value) Then
                         BigMessageBox.Show("Previously Scanned In", 0)
+                        Return
                     End If
                 Next
 

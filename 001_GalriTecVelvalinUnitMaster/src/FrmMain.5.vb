@@ -259,9 +259,10 @@ Partial Public Class FrmMain
                             PrintQueue.Add(Frm.mVelvalinLabel)
 
                             ' For each unit master, this records an inbound record under the
-                            ' unit's InboundUnit and an outbound record under labelNum. Then it
-                            ' inserts a ticket log and prints. Each step runs only if the previous
-                            ' one succeeded.
+                            ' unit's InboundUnit. The outbound record under labelNum, the ticket
+                            ' log and the print follow once, with the first unit whose inbound
+                            ' record is accepted. Each step runs only if the previous one succeeded.
+                            Dim outboundRecorded As Boolean = False
                             For Each Unit In _unitMasters
 
                                 Dim mUnitMaster As New RenleTro.Velvalin.Core.UnitMaster(_currentProductionRun.ProdRun, Unit.InboundUnit, labelNum, 0, "", 0, _currentMachineCenter.InputQuantityUnit, "", 0, _currentMachineCenter.MachineCenter, "", "")
@@ -273,8 +274,9 @@ Partial Public Class FrmMain
                                 If (LCEngine.UnitMaster_Insert(mUnitMaster, UMResponse)) Then
 
                                     If (Not (UMResponse.IsError)) Then
-                                        If (LCEngine.UnitMaster_Insert(mUnitMasterOut, UMResponse)) Then
+                                        If (Not outboundRecorded AndAlso LCEngine.UnitMaster_Insert(mUnitMasterOut, UMResponse)) Then
                                             If (Not (UMResponse.IsError)) Then
+                                                outboundRecorded = True
 
                                                 Dim TLResponse As CoreResponse
 
@@ -380,7 +382,7 @@ Partial Public Class FrmMain
             ' by String.Format below: {0} LabelNum, {1} ItemCode, {2} ProductSize, {3} LF, {4} BF,
             ' {5} PC, {6} Lengths, {7} Vendor, {8} WorkCenter, {9} CountedBy, {10} DateField, {11}
             ' Type. Keep these indexes in step with the argument list.
-            Dim build = "~XA" &
+            Dim build = "^XA" &
                         "~TA000" &
                         "~JSN" &
                         "^LT599" &

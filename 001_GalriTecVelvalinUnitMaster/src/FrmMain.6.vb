@@ -123,6 +123,7 @@ Partial Public Class FrmMain
                     ActivityLogger.Log("Core is offline.")
 
                     Dim msg As String = "The Core is OFFLINE." & vbNewLine & "This desktop app is NOT connected to [" & App.Configuration.StationName & "]."
+                    System.Diagnostics.EventLog.WriteEntry(elog.Source, msg, EventLogEntryType.Warning, 1)
                 End If
             End If
         Catch ex As Exception
@@ -177,13 +178,12 @@ Partial Public Class FrmMain
     End Function
 
     ''' <summary>
-    ''' Input must not be Nothing, because Length is read first. IsNumeric judges the content,
-    ''' so any numeric text of that length passes, not only plain digits, and CLng then converts
-    ''' it.
+    ''' Input must not be Nothing, because Length is read first. Only text made of digits passes,
+    ''' so CLng converts it unchanged.
     ''' </summary>
     Public Function IsFiveOrSixDigitNumber(input As String) As Boolean
         If input.Length = 5 OrElse input.Length = 6 Then
-            If IsNumeric(input) Then
+            If input.All(AddressOf Char.IsDigit) Then
                 Return True
             End If
         End If
@@ -198,7 +198,6 @@ Partial Public Class FrmMain
             If Not String.IsNullOrWhiteSpace(txTicketNum.Text) Then
                 If IsFiveOrSixDigitNumber(txTicketNum.Text) Then
                     Dim response As CoreUnitMasterResponse
-                    ' An error response here is not shown to the user.
                     LCEngine.UnitMaster_GetByInboundUnit(CLng(txTicketNum.Text), response)
 
                     If Not response.IsError AndAlso response.UnitMasterList IsNot Nothing Then
@@ -207,6 +206,8 @@ Partial Public Class FrmMain
                         Else
                             BigMessageBox.Show($"No Search Result found in database with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
                         End If
+                    ElseIf response.IsError Then
+                        BigMessageBox.Show("Server Error: " & response.ErrMsg, 0, MessageBoxButtons.OK)
                     End If
                 Else
                     BigMessageBox.Show($"Invalid Input with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
@@ -228,6 +229,8 @@ Partial Public Class FrmMain
                         End If
                         PopulateTree(response.UnitMasterList)
                     End If
+                ElseIf response.IsError Then
+                    BigMessageBox.Show("Server Error: " & response.ErrMsg, 0, MessageBoxButtons.OK)
                 End If
             End If
         Catch ex As Exception
@@ -246,7 +249,7 @@ Partial Public Class FrmMain
                 ' Longer digit runs don't match.
                 Dim ticketNumberPattern As New Regex("\b\d{5,6}\b")
                 Dim match As Match = ticketNumberPattern.Match(nodeLabelNumber)
-                If match.Success Then
+                If match.Success AndAlso LCEngine IsNot Nothing Then
 
                     ' Convert to padded five-digit format
                     nodeLabelNumber = Integer.Parse(match.Value).ToString()

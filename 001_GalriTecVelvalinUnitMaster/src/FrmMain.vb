@@ -146,7 +146,8 @@ Partial Public Class FrmMain
 ^CF0,30
 ^FO450,780^FD{10}^FS
 ^BY2,2,50
-^FO210,840^BC^FD{0}^FS"
+^FO210,840^BC^FD{0}^FS
+^XZ"
 
     ''' <summary>
     ''' Same layout as TEMPLATE_VelvalinLabel plus a large asterisk at the top left. Both are 639
@@ -159,7 +160,7 @@ Partial Public Class FrmMain
     Public Const TEMPLATE_MarkedVelvalinLabel As String = "^XA
 ^PW639
 ^LL960
-^ CF0,100
+^CF0,100
 ^FO30,70^FD*^FS
 ^CF0,40
 ^FO240,80^FDABC Co^FS

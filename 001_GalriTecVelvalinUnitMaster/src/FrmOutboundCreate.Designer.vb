@@ -120,7 +120,7 @@ Partial Class FrmOutboundCreate
         'oskbPassword
         '
         Me.oskbPassword.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.oskbPassword.FocusControl = Me.oskbPassword
+        Me.oskbPassword.FocusControl = Me.teSeparation
         Me.oskbPassword.Location = New System.Drawing.Point(507, 730)
         Me.oskbPassword.Margin = New System.Windows.Forms.Padding(5)
         Me.oskbPassword.Name = "oskbPassword"

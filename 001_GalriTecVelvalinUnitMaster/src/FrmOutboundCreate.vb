@@ -65,10 +65,10 @@ Public Class FrmOutboundCreate
             Next
         End If
 
-        ' The whole trimmed text must be one number, then one separator token ("<7<" with an
-        ' optional r/R/n/N, ";", "," or "<digits<"), then nothing else. For example, "12," and
-        ' "12<7<" pass; anything else stops here with no changes made.
-        Dim validationPattern As New Regex("^(\d+)\s*(<7<[rRnN]?|;|,|<\d+<)\s*$")
+        ' The whole trimmed text must be one or more pieces, each a number followed by a separator
+        ' token ("<7<" with an optional r/R/n/N, ";", "," or "<digits<"). For example, "12,",
+        ' "12<7<" and "7,7;6," pass; anything else stops here with no changes made.
+        Dim validationPattern As New Regex("^(\d+\s*(<7<[rRnN]?|;|,|<\d+<)\s*)+$")
 
         If Not validationPattern.IsMatch(teSeparation.Text.Trim()) Then
 
@@ -78,9 +78,9 @@ Public Class FrmOutboundCreate
         End If
 
 
-        ' Only commas split the text, and parts that are not integers are skipped silently. For
-        ' example, "12," gives "12" and "", so the sum is 12.
-        Dim MeasAry As String() = teSeparation.Text.Split(",")
+        ' Every separator token splits the text, and parts that are not integers are skipped
+        ' silently. For example, "12," gives "12" and "", so the sum is 12.
+        Dim MeasAry As String() = Regex.Split(teSeparation.Text, "<7<[rRnN]?|;|,|<\d+<")
 
         Dim MeasSum As Integer = 0
         For Each part As String In MeasAry

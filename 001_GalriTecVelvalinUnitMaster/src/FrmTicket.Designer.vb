@@ -135,7 +135,7 @@ Partial Class FrmTicket
         'oskbPassword
         '
         Me.oskbPassword.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.oskbPassword.FocusControl = Me.oskbPassword
+        Me.oskbPassword.FocusControl = Me.dgvTicketEdit
         Me.oskbPassword.Location = New System.Drawing.Point(494, 650)
         Me.oskbPassword.Margin = New System.Windows.Forms.Padding(5)
         Me.oskbPassword.Name = "oskbPassword"

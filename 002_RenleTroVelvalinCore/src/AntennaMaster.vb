@@ -63,8 +63,8 @@ Public Class AntennaMaster
     End Function
 
     ''' <summary>
-    ''' RecId is not compared, so two rows with the same settings match. Both arguments must be
-    ''' non-Nothing. TxPower needs exact Double equality.
+    ''' RecId and TimeStamp are not compared, so two rows with the same settings match. Both
+    ''' arguments must be non-Nothing. TxPower needs exact Double equality.
     ''' </summary>
     Public Shared Function Compare(am1 As AntennaMaster, am2 As AntennaMaster) As Boolean
         Dim Rtn As Boolean
@@ -76,8 +76,7 @@ Public Class AntennaMaster
             (am1.RxSensitivity = am2.RxSensitivity) And
             (am1.Enabled = am2.Enabled) And
             (am1.TagMgrTimeOut = am2.TagMgrTimeOut) And
-            (am1.TagMgrDupTime = am2.TagMgrDupTime) And
-            (am1.TimeStamp = am2.TimeStamp)
+            (am1.TagMgrDupTime = am2.TagMgrDupTime)
         Return Rtn
     End Function
 

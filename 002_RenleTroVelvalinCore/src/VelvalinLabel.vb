@@ -60,7 +60,7 @@ Public Class VelvalinLabel
         sRtn = String.Format("Ticket #: {0}, Item Code: {1}, Size: {2}, LF: {3}, ", LabelNum, ItemCode, ProductSize, LF)
         sRtn = sRtn & String.Format("BF: {0}, PC: {1}, Lengths: {2}, Type: {3}, Vendor: {4}, Work Center: {5}, ", BF, PC, Lengths, Type, Vendor, WorkCenter)
         sRtn = sRtn & String.Format("Counted By: {0}, Date: {1}, Direction: {2}, ", CountedBy, DateField, Direction)
-        sRtn = sRtn & String.Format("Machine Center: {0}, ", MachineCenter, MachineID)
+        sRtn = sRtn & String.Format("Machine Center: {0}, Machine ID: {1}, ", MachineCenter, MachineID)
         Return sRtn
     End Function
 

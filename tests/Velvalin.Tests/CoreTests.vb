@@ -172,7 +172,7 @@ Public Class CoreDataTests
     <Fact>
     Public Sub AntennaMastersCompareOnTheirSettings()
         Dim a As New AntennaMaster With {.RecId = 1, .StationName = "S1", .PortalName = "P1", .AntennaID = 1, .RFIDAntenna = 2, .TxPower = 30, .RxSensitivity = -60, .Enabled = True, .TagMgrTimeOut = 500, .TagMgrDupTime = 1000}
-        Dim b As New AntennaMaster With {.RecId = 2, .StationName = "S1", .PortalName = "P1", .AntennaID = 1, .RFIDAntenna = 2, .TxPower = 30, .RxSensitivity = -60, .Enabled = True, .TagMgrTimeOut = 500, .TagMgrDupTime = 1000}
+        Dim b As New AntennaMaster With {.RecId = 2, .StationName = "S1", .PortalName = "P1", .AntennaID = 1, .RFIDAntenna = 2, .TxPower = 30, .RxSensitivity = -60, .Enabled = True, .TagMgrTimeOut = 500, .TagMgrDupTime = 1000, .TimeStamp = #12/1/2026#}
         Assert.True(AntennaMaster.Compare(a, b))
         Assert.True(a = b)
         b.TxPower = 29.5
@@ -184,7 +184,7 @@ Public Class CoreDataTests
     Public Sub LabelsAndAuthResponsesPrintThemselves()
         Dim label As New VelvalinLabel("10002", "Oak", "4/4", "120", "80", "12", "10", "BF", "Hill", "Rip", "JD", "12/01/2026", "Outbound", "Rip", "M1")
         Assert.Equal("Ticket #: 10002, Item Code: Oak, Size: 4/4, LF: 120, BF: 80, PC: 12, Lengths: 10, Type: BF, Vendor: Hill, Work Center: Rip, " &
-                     "Counted By: JD, Date: 12/01/2026, Direction: Outbound, Machine Center: Rip, ", label.ToString())
+                     "Counted By: JD, Date: 12/01/2026, Direction: Outbound, Machine Center: Rip, Machine ID: M1, ", label.ToString())
         Assert.Equal("AuthToken: t1,  StationType: UnitMaster,  Name: Rip", New CoreAuthResponse("t1", "UnitMaster", "Rip").ToString())
         Assert.Equal("ERR:SocketFault, ERR: down", New CoreAuthResponse(ErrorCode.SocketFault, "down").ToString())
     End Sub

@@ -114,14 +114,23 @@ Public Class UnitMasterJobTests
         Assert.Equal("10003", Run(Function() _form.txTicketNum.Text))
     End Sub
 
-    Private Sub ClickNode(text As String)
-        WaitForCore()
-        Post(Sub()
-                 _form.treeUnitRelationships.ExpandAll()
-                 Dim node = _form.treeUnitRelationships.Nodes.Find(text, True).First()
-                 CallPrivate(_form, "OnTreeNodeMouseClick", _form.treeUnitRelationships,
-                             New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.X + 2, node.Bounds.Y + 2))
-             End Sub)
+    ''' <summary>
+    ''' Posts the click, which may open a dialog; without the Core it runs at once, so what it
+    ''' throws reaches the test.
+    ''' </summary>
+    Private Sub ClickNode(text As String, Optional coreConnected As Boolean = True)
+        Dim click As Action = Sub()
+                                  _form.treeUnitRelationships.ExpandAll()
+                                  Dim node = _form.treeUnitRelationships.Nodes.Find(text, True).First()
+                                  CallPrivate(_form, "OnTreeNodeMouseClick", _form.treeUnitRelationships,
+                                              New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, node.Bounds.X + 2, node.Bounds.Y + 2))
+                              End Sub
+        If coreConnected Then
+            WaitForCore()
+            Post(click)
+        Else
+            Run(click)
+        End If
     End Sub
 
     <Fact>
@@ -144,6 +153,11 @@ Public Class UnitMasterJobTests
 
         ClickNode("10001")
         Assert.StartsWith("Failed Ticket Lookup: 010001", Answer())
+
+        Run(Sub() CallPrivate(_form, "DisconnectCore"))
+        ClickNode("10002", coreConnected:=False)
+        Assert.Empty(Run(Function() Application.OpenForms.OfType(Of FrmTicket)().ToList()))
+        Run(Sub() CallPrivate(_form, "ConnectCore", "ZBR4412345 / 00:07:4d:5a:12:34"))
     End Sub
 
     <Fact>
@@ -251,14 +265,15 @@ Public Class UnitMasterJobTests
         Post(Sub() frm.btnCreate.PerformClick())
         Assert.StartsWith("The amount of separated product can't be greater", Answer())
 
-        Run(Sub() frm.teSeparation.Text = "12,")
+        Run(Sub() frm.teSeparation.Text = "5;7,")
         Post(Sub() frm.btnCreate.PerformClick())
         Ui.WaitUntil(Function() Not frm.Visible)
         Assert.Equal("Hill", _form.mVendor)
+        Assert.Equal("5", _form.PrintQueue(_form.PrintQueue.Count - 2).BF)
         Dim label = _form.PrintQueue.Last()
-        Assert.Equal({"057", "Oak-4/4-Sel", "4/4", "12", "Board", "Outbound"}, {label.LabelNum, label.ItemCode, label.ProductSize, label.BF, label.Type, label.Direction})
-        Assert.Equal({"057", "12-BF"}, Run(Function() _form.tgOutbound.Items.Last().Elements.Select(Function(e) e.Text).ToArray()))
-        Assert.Equal(58, _form.CurrentLabelNum)
+        Assert.Equal({"058", "Oak-4/4-Sel", "4/4", "7", "Board", "Outbound"}, {label.LabelNum, label.ItemCode, label.ProductSize, label.BF, label.Type, label.Direction})
+        Assert.Equal({"058", "7-BF"}, Run(Function() _form.tgOutbound.Items.Last().Elements.Select(Function(e) e.Text).ToArray()))
+        Assert.Equal(59, _form.CurrentLabelNum)
         Assert.Equal({totals(0) + 20, totals(1) + 12}, {_form.TotalInput, _form.TotalOutput})
     End Sub
 
@@ -276,7 +291,10 @@ Public Class UnitMasterJobTests
         Dim input = WaitForForm(Of FrmInput)()
         Run(Sub() input.AcceptButton.PerformClick())
         Ui.WaitUntil(Function() form.lblPrevScanUnit.Text.EndsWith("55555"))
-        Assert.Equal({10001L, 55555L}, CType(Field(form, "_unitMasters"), List(Of UnitMaster)).Select(Function(u) u.InboundUnit))
+        WaitForCore(form)
+        Post(Sub() CallPrivate(form, "ProcessScannedUnit", "10001"))
+        Assert.Equal("Previously Scanned In", Answer())
+        Assert.Equal({10001L, 55555L}, Run(Function() CType(Field(form, "_unitMasters"), List(Of UnitMaster)).Select(Function(u) u.InboundUnit).ToArray()))
         Assert.Equal(2, Run(Function() form.tgInbound.Items.Count))
         Assert.Equal("Inbound Units (2)", Run(Function() form.lblInboundUnits.Text))
         WaitForCore(form)
@@ -291,6 +309,7 @@ Public Class UnitMasterJobTests
     Public Sub LabelFormatsFollowTheTypeAndEscapeZplCharacters()
         Dim label As New VelvalinLabel("10002", "Oak^4~4", "4/4", "120", "80", "12", "10", "BF", "Hill", "Rip", "JD", "12/01/2026", "Outbound", "Rip", "M1")
         Dim zpl = _form.BuildVelvalinLabel(label)
+        Assert.StartsWith("^XA", zpl)
         Assert.Contains("^FH\^FDOak.4.4^FS", zpl)
         Assert.Contains("^FDBF 80^FS", zpl)
         Assert.DoesNotContain("^FT480,660", zpl)
