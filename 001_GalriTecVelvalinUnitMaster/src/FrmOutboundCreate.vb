@@ -11,6 +11,12 @@ Public Class FrmOutboundCreate
     Private BoardCount As Integer
 
     ''' <summary>
+    ''' The separator tokens that end each piece of the separation text; validation and splitting
+    ''' both use it.
+    ''' </summary>
+    Private Const SeparatorPattern As String = "<7<[rRnN]?|;|,|<\d+<"
+
+    ''' <summary>
     ''' Row 0 takes the input amount in the machine center's input unit; the rows after it hold the
     ''' parent's current values, which btnCreate_Click copies back.
     ''' </summary>
@@ -68,7 +74,7 @@ Public Class FrmOutboundCreate
         ' The whole trimmed text must be one or more pieces, each a number followed by a separator
         ' token ("<7<" with an optional r/R/n/N, ";", "," or "<digits<"). For example, "12,",
         ' "12<7<" and "7,7;6," pass; anything else stops here with no changes made.
-        Dim validationPattern As New Regex("^(\d+\s*(<7<[rRnN]?|;|,|<\d+<)\s*)+$")
+        Dim validationPattern As New Regex("^(\d+\s*(" & SeparatorPattern & ")\s*)+$")
 
         If Not validationPattern.IsMatch(teSeparation.Text.Trim()) Then
 
@@ -80,7 +86,7 @@ Public Class FrmOutboundCreate
 
         ' Every separator token splits the text, and parts that are not integers are skipped
         ' silently. For example, "12," gives "12" and "", so the sum is 12.
-        Dim MeasAry As String() = Regex.Split(teSeparation.Text, "<7<[rRnN]?|;|,|<\d+<")
+        Dim MeasAry As String() = Regex.Split(teSeparation.Text, SeparatorPattern)
 
         Dim MeasSum As Integer = 0
         For Each part As String In MeasAry
