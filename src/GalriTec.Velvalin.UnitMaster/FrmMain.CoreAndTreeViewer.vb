@@ -19,46 +19,44 @@ Imports Newtonsoft.Json
 Partial Public Class FrmMain
     Inherits Form
 
-    Private LCEngine As CoreClientControl
-
 #Region "Core Communication"
 
     Private Sub ConnectCore(token As String)
         Try
             ' The previous client is shut down before a new one is made, so only one client
             ' runs at a time. Failures here are only logged.
-            If Not IsNothing(LCEngine) Then
-                LCEngine.Shutdown()
+            If Not IsNothing(coreClient) Then
+                coreClient.Shutdown()
                 Threading.Thread.Sleep(500)
 
-                LCEngine = Nothing
+                coreClient = Nothing
             End If
 
             AppLogger.LogMsg(LogLevel.Info, "FrmMain.ConnectCore: [{0}] is connecting to [{1}]", Me.Name, App.Configuration.CoreEndPointName)
-            LCEngine = New CoreClientControl(App.Configuration.CoreEndPointName, token)
-            AddHandler LCEngine.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
-            AddHandler LCEngine.AuthenticationChanged, AddressOf OnAuthenticationChanged
+            coreClient = New CoreClientControl(App.Configuration.CoreEndPointName, token)
+            AddHandler coreClient.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
+            AddHandler coreClient.AuthenticationChanged, AddressOf OnAuthenticationChanged
 
             AppLogger.LogMsg(LogLevel.Info, "FrmMain.ConnectCore: Core engine is starting..")
-            LCEngine.Start()
+            coreClient.Start()
         Catch ex As Exception
             AppLogger.LogMsg(LogLevel.Error, "FrmMain.ConnectCore: Encountered an exception: [{0}]", ex.Message & vbNewLine & ex.ToString)
         End Try
     End Sub
     Private Sub DisconnectCore()
         Try
-            If Not IsNothing(LCEngine) Then
+            If Not IsNothing(coreClient) Then
                 ' Handlers are removed first, so events raised during shutdown no longer reach
                 ' this form.
-                RemoveHandler LCEngine.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
-                RemoveHandler LCEngine.AuthenticationChanged, AddressOf OnAuthenticationChanged
+                RemoveHandler coreClient.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
+                RemoveHandler coreClient.AuthenticationChanged, AddressOf OnAuthenticationChanged
                 ' The calling thread blocks for whatever ShutdownWithWait takes plus a fixed
                 ' 2.5 s sleep before the second Shutdown.
-                LCEngine.ShutdownWithWait(2000)
+                coreClient.ShutdownWithWait(2000)
                 Threading.Thread.Sleep(2500)
-                LCEngine.Shutdown()
+                coreClient.Shutdown()
             End If
-            LCEngine = Nothing
+            coreClient = Nothing
 
             ' lblCoreStatus.Tag must hold a format string with a {0} placeholder. Both status
             ' handlers rely on it too.
@@ -198,7 +196,7 @@ Partial Public Class FrmMain
             If Not String.IsNullOrWhiteSpace(txTicketNum.Text) Then
                 If IsFiveOrSixDigitNumber(txTicketNum.Text) Then
                     Dim response As CoreUnitMasterResponse
-                    LCEngine.UnitMaster_GetByInboundUnit(CLng(txTicketNum.Text), response)
+                    coreClient.UnitMaster_GetByInboundUnit(CLng(txTicketNum.Text), response)
 
                     If Not response.IsError AndAlso response.UnitMasterList IsNot Nothing Then
                         If response.UnitMasterList.Count > 0 Then
@@ -217,7 +215,7 @@ Partial Public Class FrmMain
                 Dim eDate As DateTime = dtpEndDate.Value
 
                 Dim response As CoreUnitMasterResponse
-                LCEngine.UnitMaster_GetByDateRange(sDate, eDate, response)
+                coreClient.UnitMaster_GetByDateRange(sDate, eDate, response)
 
                 If Not response.IsError AndAlso response.UnitMasterList IsNot Nothing Then
                     If response.UnitMasterList.Count > 0 Then
@@ -249,13 +247,13 @@ Partial Public Class FrmMain
                 ' Longer digit runs don't match.
                 Dim ticketNumberPattern As New Regex("\b\d{5,6}\b")
                 Dim match As Match = ticketNumberPattern.Match(nodeLabelNumber)
-                If match.Success AndAlso LCEngine IsNot Nothing Then
+                If match.Success AndAlso coreClient IsNot Nothing Then
 
                     ' Convert to padded five-digit format
                     nodeLabelNumber = Integer.Parse(match.Value).ToString()
                     nodeLabelNumber = nodeLabelNumber.PadLeft(5, "0"c)
                     Dim resp As CoreTicketLogResponse
-                    LCEngine.TicketLog_GetByLabelNum(nodeLabelNumber, resp)
+                    coreClient.TicketLog_GetByLabelNum(nodeLabelNumber, resp)
                     If Not resp.IsError AndAlso
                         resp.TicketResponse IsNot Nothing Then
 
@@ -270,7 +268,7 @@ Partial Public Class FrmMain
                         ' The second try pads to six, so "12345" is looked up again as
                         ' "012345". A failure message shows this six-digit form.
                         nodeLabelNumber = nodeLabelNumber.PadLeft(6, "0"c)
-                        LCEngine.TicketLog_GetByLabelNum(nodeLabelNumber, resp)
+                        coreClient.TicketLog_GetByLabelNum(nodeLabelNumber, resp)
                         If Not resp.IsError AndAlso resp.TicketResponse IsNot Nothing Then
                             Using kForm As New FrmTicket(resp.TicketResponse, True)
                                 If kForm.ShowDialog() = DialogResult.OK Then

@@ -320,8 +320,8 @@ Partial Public Class FrmMain
                 If _currentState = SysState.Processing Then
                     Dim R As CoreUnitMasterResponse
                     R = New CoreUnitMasterResponse
-                    If LCEngine IsNot Nothing Then
-                        LCEngine.UnitMaster_GetByInboundAndOutboundUnit(CDbl(value), CDbl(value), R)
+                    If coreClient IsNot Nothing Then
+                        coreClient.UnitMaster_GetByInboundAndOutboundUnit(CDbl(value), CDbl(value), R)
                         If R.IsError = False Then
                             If R.UnitMasterList IsNot Nothing AndAlso R.UnitMasterList.Count > 0 Then
                                 AddInboundTile(value, "")
@@ -343,7 +343,7 @@ Partial Public Class FrmMain
                                         Dim um As New RenleTro.Velvalin.Core.UnitMaster(_currentProductionRun.ProdRun, CLng(value), CLng(value), 0, "", 0,
                                                 _currentMachineCenter.InputQuantityUnit, "", 0, _currentMachineCenter.MachineCenter, "", "")
                                         Dim CFR As New RenleTro.Velvalin.Core.CoreResponse
-                                        If LCEngine.UnitMaster_Insert(um, CFR) = True Then
+                                        If coreClient.UnitMaster_Insert(um, CFR) = True Then
                                             ' The cache is updated only after the server accepts
                                             ' the insert, so a failed insert is not treated as
                                             ' scanned.

@@ -45,7 +45,7 @@ Partial Public Class FrmMain
         Dim ProdRunResp As CoreProductionRunMasterResponse
         ' Run numbers are sent with a leading "0". For example, CurrentProductionRun 41 looks up
         ' "041", and a new run would be "042".
-        LCEngine.ProductionRunMaster_GetByProdRunAndMachineID("0" & App.Configuration.CurrentProductionRun.ToString(), App.Configuration.MachineID, ProdRunResp)
+        coreClient.ProductionRunMaster_GetByProdRunAndMachineID("0" & App.Configuration.CurrentProductionRun.ToString(), App.Configuration.MachineID, ProdRunResp)
 
         If (Not (ProdRunResp.IsError) AndAlso Not (ProdRunResp.ProductionRunList Is Nothing) AndAlso ProdRunResp.ProductionRunList.Count > 0) Then
             ' The stored run is reused only when it is not Closed and belongs to this machine
@@ -81,7 +81,7 @@ Partial Public Class FrmMain
 
             Dim Response2 As CoreResponse
 
-            LCEngine.ProductionRunMaster_Insert(_currentProductionRun, Response2)
+            coreClient.ProductionRunMaster_Insert(_currentProductionRun, Response2)
 
             If (Response2.IsError) Then
                 BigMessageBox.Show("Failed to create new production run (previous: " & (App.Configuration.CurrentProductionRun + 1).ToString() & ") on selected Machine Center: " & App.Configuration.MachineID &
@@ -137,7 +137,7 @@ Partial Public Class FrmMain
             'GET THE CURRENT LABEL NUM HERE
             If (PrintQueue.Count = 0) Then
                 Dim ResponseLabelNum As New CoreTicketLogResponse
-                LCEngine.TicketLog_GetHighestLabelNum("Outbound", ResponseLabelNum)
+                coreClient.TicketLog_GetHighestLabelNum("Outbound", ResponseLabelNum)
                 If ResponseLabelNum IsNot Nothing AndAlso (ResponseLabelNum.LabelNum IsNot Nothing OrElse ResponseLabelNum.ErrCode = ErrorCode.NoItemsFoundInQuery) Then
                     If (Not ResponseLabelNum.IsError OrElse ResponseLabelNum.ErrCode = ErrorCode.NoItemsFoundInQuery) Then
                         ' When no outbound tickets exist yet, numbering starts at 1. Otherwise it
@@ -190,7 +190,7 @@ Partial Public Class FrmMain
             Dim itemCode As String = tempItem.Elements(1).Text
 
             Dim Response As CoreTicketLogResponse
-            LCEngine.TicketLog_GetByLabelNum(labelNum, Response)
+            coreClient.TicketLog_GetByLabelNum(labelNum, Response)
 
             If (Response.IsError OrElse Response.TicketResponse Is Nothing) Then
                 BigMessageBox.Show("Encountered Error When Trying to Retrieve a Ticket: " & Response.ErrMsg & ", Please Contact a System Admin",
@@ -271,16 +271,16 @@ Partial Public Class FrmMain
 
                                 ' Each call sends one unit master at a time, so steps that
                                 ' completed for earlier units stay recorded.
-                                If (LCEngine.UnitMaster_Insert(mUnitMaster, UMResponse)) Then
+                                If (coreClient.UnitMaster_Insert(mUnitMaster, UMResponse)) Then
 
                                     If (Not (UMResponse.IsError)) Then
-                                        If (Not outboundRecorded AndAlso LCEngine.UnitMaster_Insert(mUnitMasterOut, UMResponse)) Then
+                                        If (Not outboundRecorded AndAlso coreClient.UnitMaster_Insert(mUnitMasterOut, UMResponse)) Then
                                             If (Not (UMResponse.IsError)) Then
                                                 outboundRecorded = True
 
                                                 Dim TLResponse As CoreResponse
 
-                                                LCEngine.TicketLog_Insert(queuedLabel, TLResponse)
+                                                coreClient.TicketLog_Insert(queuedLabel, TLResponse)
 
                                                 If (Not TLResponse.IsError) Then
 
@@ -333,7 +333,7 @@ Partial Public Class FrmMain
             If (Not wasThere) Then
                 'Try to find the Tile
                 Dim Response As CoreTicketLogResponse
-                LCEngine.TicketLog_GetByLabelNum(labelNum, Response)
+                coreClient.TicketLog_GetByLabelNum(labelNum, Response)
 
                 If (Response.IsError OrElse Response.TicketResponse Is Nothing) Then
                     BigMessageBox.Show("Encountered Error When Trying to Retrieve a Ticket: " & Response.ErrMsg, "ERROR: Failed to Get Current Label Num", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.None)
@@ -470,7 +470,7 @@ Partial Public Class FrmMain
         _currentProductionRun.Status = "Closed"
         _currentProductionRun.TimeStamp = DateTime.Now
         Dim Response2 As CoreResponse
-        LCEngine.ProductionRunMaster_Update(_currentProductionRun, Response2)
+        coreClient.ProductionRunMaster_Update(_currentProductionRun, Response2)
 
         If (Response2.IsError) Then
             BigMessageBox.Show("Failed to close current production run (previous: " & (App.Configuration.CurrentProductionRun + 1).ToString() & ") on selected Machine Center: " & App.Configuration.MachineID &

@@ -118,7 +118,7 @@ Partial Public Class FrmMain
          'Ok get the list of machine centers
          If mCoreConnected Then
             Dim response As CoreMachineCenterResponse
-            LCEngine.MachineCenterInfo_GetAll(response)
+            coreClient.MachineCenterInfo_GetAll(response)
             If response IsNot Nothing AndAlso Not response.IsError AndAlso response.MachineCenterList.Count > 0 Then
                ' A blank first entry lets the output process be left unselected.
                cbOutputProcess.Items.Clear()
@@ -320,7 +320,7 @@ Partial Public Class FrmMain
       ' is returned with no message.
       If _isLoaded AndAlso mCoreConnected Then
          ' response is filled by the call. On failure _machineCenters keeps its previous list.
-         LCEngine.MachineCenterInfo_GetAll(response)
+         coreClient.MachineCenterInfo_GetAll(response)
          If response IsNot Nothing AndAlso Not response.IsError AndAlso response.MachineCenterList.Count > 0 Then
             _machineCenters = response.MachineCenterList
             Return True

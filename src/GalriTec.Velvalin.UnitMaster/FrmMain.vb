@@ -62,7 +62,6 @@ Partial Public Class FrmMain
 
     Public PrintQueue As New List(Of VelvalinLabel)
 
-    Private mClient As CoreClientControl
     Public mCoreConnected As Boolean
     Private _isLoaded As Boolean
 

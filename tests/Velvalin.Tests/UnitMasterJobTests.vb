@@ -39,7 +39,7 @@ Public Class UnitMasterJobTests
     ''' </summary>
     Private Sub WaitForCore(Optional form As FrmMain = Nothing)
         Ui.WaitUntil(Function()
-                         Dim engine = Field(If(form, _form), "LCEngine")
+                         Dim engine = Field(If(form, _form), "coreClient")
                          Return engine IsNot Nothing AndAlso Field(engine, "_authToken") IsNot Nothing
                      End Function)
     End Sub
@@ -71,7 +71,7 @@ Public Class UnitMasterJobTests
         Assert.Equal("10001,", App.Configuration.InboundList)
         Assert.Equal("10002,", App.Configuration.OutboundList)
         Assert.Equal(bounds, App.Configuration.Bounds)
-        Assert.Null(Field(form, "LCEngine"))
+        Assert.Null(Field(form, "coreClient"))
         Assert.Null(Field(form, "_printerControl"))
         Assert.Equal(0, engine.NumberOfConnectedScanners)
         App.Configuration.InboundList = ""
@@ -299,7 +299,7 @@ Public Class UnitMasterJobTests
         Assert.Equal("Inbound Units (2)", Run(Function() form.lblInboundUnits.Text))
         WaitForCore(form)
         Dim found As New CoreUnitMasterResponse
-        CType(Field(form, "LCEngine"), CoreClientControl).UnitMaster_GetByInboundAndOutboundUnit(55555, 55555, found)
+        CType(Field(form, "coreClient"), CoreClientControl).UnitMaster_GetByInboundAndOutboundUnit(55555, 55555, found)
         Assert.Equal("042", found.UnitMasterList.Single().ProdRun)
         Run(Sub() form.Close())
         App.Configuration.InboundList = ""
