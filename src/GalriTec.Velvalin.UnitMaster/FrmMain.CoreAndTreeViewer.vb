@@ -202,13 +202,13 @@ Partial Public Class FrmMain
                         If response.UnitMasterList.Count > 0 Then
                             PopulateTree(response.UnitMasterList)
                         Else
-                            BigMessageBox.Show($"No Search Result found in database with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+                            BigMessageBox.Show($"No Search Result found in database with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, 0)
                         End If
                     ElseIf response.IsError Then
                         BigMessageBox.Show("Server Error: " & response.ErrMsg, 0, MessageBoxButtons.OK)
                     End If
                 Else
-                    BigMessageBox.Show($"Invalid Input with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+                    BigMessageBox.Show($"Invalid Input with Ticket# {vbNewLine} {vbNewLine}", "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, 0)
                 End If
             Else
                 Dim sDate As DateTime = dtpStartDate.Value
@@ -257,9 +257,9 @@ Partial Public Class FrmMain
                     If Not resp.IsError AndAlso
                         resp.TicketResponse IsNot Nothing Then
 
-                        Using kForm As New FrmTicket(resp.TicketResponse, True)
+                        Using ticketForm As New FrmTicket(resp.TicketResponse, True)
                             ' A label is printed only when the ticket dialog returns OK.
-                            If kForm.ShowDialog() = DialogResult.OK Then
+                            If ticketForm.ShowDialog() = DialogResult.OK Then
                                 Dim labelFormatString As String = BuildVelvalinLabel(resp.TicketResponse)
                                 _printerControl.SendLabelFormat(labelFormatString)
                             End If
@@ -270,14 +270,14 @@ Partial Public Class FrmMain
                         nodeLabelNumber = nodeLabelNumber.PadLeft(6, "0"c)
                         coreClient.TicketLog_GetByLabelNum(nodeLabelNumber, resp)
                         If Not resp.IsError AndAlso resp.TicketResponse IsNot Nothing Then
-                            Using kForm As New FrmTicket(resp.TicketResponse, True)
-                                If kForm.ShowDialog() = DialogResult.OK Then
+                            Using ticketForm As New FrmTicket(resp.TicketResponse, True)
+                                If ticketForm.ShowDialog() = DialogResult.OK Then
                                     Dim labelFormatString As String = BuildVelvalinLabel(resp.TicketResponse)
                                     _printerControl.SendLabelFormat(labelFormatString)
                                 End If
                             End Using
                         Else
-                            BigMessageBox.Show("Failed Ticket Lookup: " & nodeLabelNumber & vbNewLine & "Error: " & resp.ErrMsg, "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+                            BigMessageBox.Show("Failed Ticket Lookup: " & nodeLabelNumber & vbNewLine & "Error: " & resp.ErrMsg, "Hmmm", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, 0)
                         End If
                     End If
                 End If
@@ -288,16 +288,13 @@ Partial Public Class FrmMain
         treeUnitRelationships.Nodes.Clear()
 
         ' Groups records by inbound unit so each unit's outgoing links come from one lookup.
-        ' The string keys are converted to Long on the way in.
         Dim connectionsDictionary As New Dictionary(Of Long, List(Of RenleTro.Velvalin.Core.UnitMaster))
 
         For Each record In list
-            Dim inboundUnitNum As Long = record.InboundUnit
-            Dim inboundUnitString As String = inboundUnitNum.ToString()
-            If Not connectionsDictionary.ContainsKey(inboundUnitString)
-                connectionsDictionary(inboundUnitString) = New List(Of RenleTro.Velvalin.Core.UnitMaster)
+            If Not connectionsDictionary.ContainsKey(record.InboundUnit)
+                connectionsDictionary(record.InboundUnit) = New List(Of RenleTro.Velvalin.Core.UnitMaster)
             End If
-            connectionsDictionary(inboundUnitString).Add(record)
+            connectionsDictionary(record.InboundUnit).Add(record)
         Next
 
         'find root connections 
@@ -308,7 +305,7 @@ Partial Public Class FrmMain
             Dim outboundKey As String = rootConnector.OutboundUnit.ToString()
             ' A record whose inbound and outbound unit match is a root. Each root starts with
             ' a fresh visited set, so one unit can appear under several roots.
-            Dim topLevelNode As TreeNode = treeUnitRelationships.Nodes.Add(inboundKey, $"{inboundKey}")
+            Dim topLevelNode As TreeNode = treeUnitRelationships.Nodes.Add(inboundKey, inboundKey)
             AddChildNodes(topLevelNode, outboundKey, connectionsDictionary, New HashSet(Of Long))
         Next
     End Sub
@@ -326,7 +323,7 @@ Partial Public Class FrmMain
                 ' mark roots, not children.
                 If Not visited.Contains(outboundKey) AndAlso inboundKey <> outboundKey Then
                     visited.Add(outboundKey)
-                    Dim childNode As TreeNode = parentNode.Nodes.Add(outboundKey, $"{outboundKey}")
+                    Dim childNode As TreeNode = parentNode.Nodes.Add(outboundKey, outboundKey)
                     AddChildNodes(childNode, outboundKey, connectionsDictionary, visited)
                 End If
             Next

@@ -27,7 +27,7 @@ Partial Class FrmMain
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.btnMenu = New System.Windows.Forms.Button()
         Me.PictureBox2 = New System.Windows.Forms.PictureBox()
-        Me.Label4 = New System.Windows.Forms.Label()
+        Me.lblStartup = New System.Windows.Forms.Label()
         Me.picNAPEX = New System.Windows.Forms.PictureBox()
         Me.lblOutboundUnits = New System.Windows.Forms.Label()
         Me.btnEndProdRun = New System.Windows.Forms.Button()
@@ -249,16 +249,16 @@ Partial Class FrmMain
         Me.PictureBox2.TabIndex = 113
         Me.PictureBox2.TabStop = False
         '
-        'Label4
+        'lblStartup
         '
-        Me.Label4.BackColor = System.Drawing.Color.AntiqueWhite
-        Me.Label4.Font = New System.Drawing.Font("", 20.0!)
-        Me.Label4.Location = New System.Drawing.Point(450, 350)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(500, 40)
-        Me.Label4.TabIndex = 3
-        Me.Label4.Text = ""
-        Me.Label4.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.lblStartup.BackColor = System.Drawing.Color.AntiqueWhite
+        Me.lblStartup.Font = New System.Drawing.Font("", 20.0!)
+        Me.lblStartup.Location = New System.Drawing.Point(450, 350)
+        Me.lblStartup.Name = "lblStartup"
+        Me.lblStartup.Size = New System.Drawing.Size(500, 40)
+        Me.lblStartup.TabIndex = 3
+        Me.lblStartup.Text = ""
+        Me.lblStartup.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'picNAPEX
         '
@@ -692,7 +692,7 @@ Partial Class FrmMain
         Me.ClientSize = New System.Drawing.Size(1372, 878)
         Me.Controls.Add(Me.btnExitTreeView)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.lblStartup)
         Me.Controls.Add(Me.lblProductionRun)
         Me.Controls.Add(Me.btnStartProductionRun)
         Me.Controls.Add(Me.lblSummary)
@@ -749,7 +749,7 @@ Partial Class FrmMain
     Friend WithEvents PictureBox1 As PictureBox
     Friend WithEvents btnMenu As Button
     Friend WithEvents PictureBox2 As PictureBox
-    Friend WithEvents Label4 As Label
+    Friend WithEvents lblStartup As Label
     Friend WithEvents picNAPEX As PictureBox
     Friend WithEvents lblOutboundUnits As Label
     Friend WithEvents btnEndProdRun As Button

@@ -64,9 +64,7 @@ Partial Public Class FrmMain
             ' append yields "12,".
             Dim inBuilder As String
             For Each item In _unitMasters
-
-                Dim value = item.InboundUnit
-                inBuilder += value.ToString() + ","
+                inBuilder += item.InboundUnit.ToString() + ","
             Next
             App.Configuration.InboundList = inBuilder
         Else
@@ -98,10 +96,9 @@ Partial Public Class FrmMain
         ' Only instances with an empty main window title are killed. Ones showing a window are
         ' left running.
         Dim processes = Diagnostics.Process.GetProcessesByName("printTimer")
-        For Each p2 As Diagnostics.Process In processes
-            Dim t As String = p2.MainWindowTitle
-            If t = "" Then
-                p2.Kill()
+        For Each timerProcess As Diagnostics.Process In processes
+            If timerProcess.MainWindowTitle = "" Then
+                timerProcess.Kill()
             End If
         Next
 

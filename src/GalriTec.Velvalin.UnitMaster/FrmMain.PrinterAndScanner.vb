@@ -135,9 +135,9 @@ Partial Public Class FrmMain
 
             Dim StatusText = "Starting"
 
-            Dim BGColor As Color = Color.Black
+            Dim TextColor As Color = Color.Black
 
-            Dim TextColor As Color = Color.Yellow
+            Dim BGColor As Color = Color.Yellow
 
             Select Case PrinterState
 
@@ -145,62 +145,62 @@ Partial Public Class FrmMain
 
                     StatusText = "Starting"
 
-                    BGColor = Color.Black
+                    TextColor = Color.Black
 
-                    TextColor = Color.Yellow
+                    BGColor = Color.Yellow
 
 
                 Case PrinterControl.CtrlState.Stopped
 
                     StatusText = "Stopped"
 
-                    BGColor = Color.White
+                    TextColor = Color.White
 
-                    TextColor = Color.Red
+                    BGColor = Color.Red
 
 
                 Case PrinterControl.CtrlState.Faulted
 
                     StatusText = "Fault"
 
-                    BGColor = Color.White
+                    TextColor = Color.White
 
-                    TextColor = Color.Red
+                    BGColor = Color.Red
 
 
                 Case PrinterControl.CtrlState.Idle
 
                     StatusText = "Idle"
 
-                    BGColor = Color.Black
+                    TextColor = Color.Black
 
-                    TextColor = Color.LightGreen
+                    BGColor = Color.LightGreen
 
 
                 Case PrinterControl.CtrlState.PrintingLabel
 
                     StatusText = "Printing"
 
-                    BGColor = Color.Black
+                    TextColor = Color.Black
 
-                    TextColor = Color.Green
+                    BGColor = Color.Green
 
 
                 Case Else
 
                     StatusText = "Unknown"
 
-                    BGColor = Color.White
+                    TextColor = Color.White
 
-                    TextColor = Color.Red
+                    BGColor = Color.Red
 
             End Select
 
             lblPrinterStatus.Text = "Printer Status: " & StatusText
 
-            lblPrinterStatus.ForeColor = BGColor
+            lblPrinterStatus.ForeColor = TextColor
 
-            lblPrinterStatus.BackColor = TextColor
+            lblPrinterStatus.BackColor = BGColor
 
         Catch ex As Exception
 
@@ -214,14 +214,14 @@ Partial Public Class FrmMain
 
         Try
 
-            Dim pc As Boolean = False
+            Dim connected As Boolean = False
 
 
             ' A missing printer control is reported as disconnected.
-            If _printerControl IsNot Nothing Then pc = _printerControl.IsConnected
+            If _printerControl IsNot Nothing Then connected = _printerControl.IsConnected
 
 
-            If pc = True Then
+            If connected = True Then
 
                 ' Unlike the scanner status, this logs on every refresh, not only on a change.
                 ActivityLogger.Log("Label Printer Connected")
@@ -233,13 +233,13 @@ Partial Public Class FrmMain
             End If
 
 
-            Dim statusText = String.Format("Printer: {0}", If(pc = True, "CONNECTED", "DISCONNECTED"))
+            Dim statusText = String.Format("Printer: {0}", If(connected = True, "CONNECTED", "DISCONNECTED"))
 
             lblPrinterStatus.Text = statusText
 
-            lblPrinterStatus.ForeColor = If(pc = True, Color.Black, Color.White)
+            lblPrinterStatus.ForeColor = If(connected = True, Color.Black, Color.White)
 
-            lblPrinterStatus.BackColor = If(pc = True, Color.LimeGreen, Color.Red)
+            lblPrinterStatus.BackColor = If(connected = True, Color.LimeGreen, Color.Red)
 
         Catch ex As Exception
 
@@ -318,16 +318,15 @@ Partial Public Class FrmMain
                 ' Units are looked up or created only in the Processing state and only when a core
                 ' client exists; in any other case the scan is dropped silently.
                 If _currentState = SysState.Processing Then
-                    Dim R As CoreUnitMasterResponse
-                    R = New CoreUnitMasterResponse
+                    Dim response As New CoreUnitMasterResponse
                     If coreClient IsNot Nothing Then
-                        coreClient.UnitMaster_GetByInboundAndOutboundUnit(CDbl(value), CDbl(value), R)
-                        If R.IsError = False Then
-                            If R.UnitMasterList IsNot Nothing AndAlso R.UnitMasterList.Count > 0 Then
+                        coreClient.UnitMaster_GetByInboundAndOutboundUnit(CDbl(value), CDbl(value), response)
+                        If response.IsError = False Then
+                            If response.UnitMasterList IsNot Nothing AndAlso response.UnitMasterList.Count > 0 Then
                                 AddInboundTile(value, "")
                                 ' Only the first match is cached, even if the server returns
                                 ' several.
-                                _unitMasters.Add(R.UnitMasterList(0))
+                                _unitMasters.Add(response.UnitMasterList(0))
                                 lblPrevScanUnit.Text = "Last scanned item: " & value
                             Else
 
@@ -342,8 +341,8 @@ Partial Public Class FrmMain
                                         ' point.
                                         Dim um As New RenleTro.Velvalin.Core.UnitMaster(_currentProductionRun.ProdRun, CLng(value), CLng(value), 0, "", 0,
                                                 _currentMachineCenter.InputQuantityUnit, "", 0, _currentMachineCenter.MachineCenter, "", "")
-                                        Dim CFR As New RenleTro.Velvalin.Core.CoreResponse
-                                        If coreClient.UnitMaster_Insert(um, CFR) = True Then
+                                        Dim insertResponse As New RenleTro.Velvalin.Core.CoreResponse
+                                        If coreClient.UnitMaster_Insert(um, insertResponse) = True Then
                                             ' The cache is updated only after the server accepts
                                             ' the insert, so a failed insert is not treated as
                                             ' scanned.
@@ -354,17 +353,17 @@ Partial Public Class FrmMain
                                             lblPrevScanUnit.Text = "Last scanned item: " & value
 
                                         Else
-                                            BigMessageBox.Show("Error adding ticket: " & CFR.ErrMsg, 0, MessageBoxButtons.OK)
+                                            BigMessageBox.Show("Error adding ticket: " & insertResponse.ErrMsg, 0, MessageBoxButtons.OK)
 
-                                            AppLogger.LogMsg(Logger.LogLevel.Error, "Core Error: {0}", CFR.ErrMsg)
+                                            AppLogger.LogMsg(Logger.LogLevel.Error, "Core Error: {0}", insertResponse.ErrMsg)
                                         End If
                                     End If
                                 End Using
                             End If
                         Else
-                            BigMessageBox.Show("Server Error: " & R.ErrMsg, 0, MessageBoxButtons.OK)
+                            BigMessageBox.Show("Server Error: " & response.ErrMsg, 0, MessageBoxButtons.OK)
 
-                            AppLogger.LogMsg(Logger.LogLevel.Error, "Core Error: {0}", R.ErrMsg)
+                            AppLogger.LogMsg(Logger.LogLevel.Error, "Core Error: {0}", response.ErrMsg)
                         End If
                     End If
                 End If
@@ -445,11 +444,11 @@ Partial Public Class FrmMain
 
         Try
 
-            Dim pc As Boolean = False
+            Dim connected As Boolean = False
 
-            If _barcodeEngine IsNot Nothing Then pc = _barcodeEngine.NumberOfConnectedScanners > 0
+            If _barcodeEngine IsNot Nothing Then connected = _barcodeEngine.NumberOfConnectedScanners > 0
 
-            If pc = True Then
+            If connected = True Then
 
                 ' Logging only when the label text changes keeps repeated refreshes out of the
                 ' activity log. This depends on the label text matching the exact strings built
@@ -467,13 +466,13 @@ Partial Public Class FrmMain
             End If
 
 
-            Dim statusText = String.Format("Barcode Scanner: {0}", If(pc = True, "CONNECTED", "DISCONNECTED"))
+            Dim statusText = String.Format("Barcode Scanner: {0}", If(connected = True, "CONNECTED", "DISCONNECTED"))
 
             lblBarcodeStatus.Text = statusText
 
-            lblBarcodeStatus.ForeColor = If(pc = True, Color.Black, Color.White)
+            lblBarcodeStatus.ForeColor = If(connected = True, Color.Black, Color.White)
 
-            lblBarcodeStatus.BackColor = If(pc = True, Color.LimeGreen, Color.Red)
+            lblBarcodeStatus.BackColor = If(connected = True, Color.LimeGreen, Color.Red)
 
         Catch ex As Exception
 

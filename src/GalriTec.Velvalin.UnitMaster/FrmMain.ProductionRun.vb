@@ -62,14 +62,14 @@ Partial Public Class FrmMain
 
             'Create a new Production Run
 
-            Dim ProdRunToCreate = New ProductionRunMaster With {
+            _currentProductionRun = New ProductionRunMaster With {
                 .ProdRun = "0" & (App.Configuration.CurrentProductionRun + 1).ToString(),
                 .MachineID = App.Configuration.MachineID,
                 .MachineCenter = App.Configuration.MachineCenter,
                 .OpenDate = DateTime.Now,
                 .CloseDate = Nothing,
                 .Status = "Open",
-                .InputMaterial = CStr(0),
+                .InputMaterial = "0",
                 .ItemCode = "",
                 .MaterialAmtRequired = 0,
                 .MaterialUM = _currentMachineCenter.InputQuantityUnit,
@@ -77,15 +77,13 @@ Partial Public Class FrmMain
                 .TimeStamp = DateTime.Now
             }
 
-            _currentProductionRun = ProdRunToCreate
+            Dim insertResponse As CoreResponse
 
-            Dim Response2 As CoreResponse
+            coreClient.ProductionRunMaster_Insert(_currentProductionRun, insertResponse)
 
-            coreClient.ProductionRunMaster_Insert(_currentProductionRun, Response2)
-
-            If (Response2.IsError) Then
+            If (insertResponse.IsError) Then
                 BigMessageBox.Show("Failed to create new production run (previous: " & (App.Configuration.CurrentProductionRun + 1).ToString() & ") on selected Machine Center: " & App.Configuration.MachineID &
-                                           " Error: " & Response2.ErrMsg, "Machine Center Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                                           " Error: " & insertResponse.ErrMsg, "Machine Center Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
 
                 Return
 
@@ -115,14 +113,14 @@ Partial Public Class FrmMain
         checkIfProdRunWasExitedWithInbounds()
     End Sub
 
-    Private Sub OnStartProductionRunClick(ByVal b As Object, ByVal c As EventArgs) Handles btnStartProductionRun.Click
+    Private Sub OnStartProductionRunClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnStartProductionRun.Click
         ' If StartProductionRun returns early, this text stays and the button remains visible.
         btnStartProductionRun.Text = "Starting Production Run"
         StartProductionRun()
 
     End Sub
 
-    Private Sub OnOutboundClick(ByVal b As Object, ByVal c As EventArgs) Handles btnCreateOutbound.Click
+    Private Sub OnOutboundClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnCreateOutbound.Click
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 
@@ -177,17 +175,17 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub OnInboundTicketDoubleClick(ByVal b As Object, ByVal c As TileItemEventArgs) Handles tcInbound.ItemDoubleClick
+    Private Sub OnInboundTicketDoubleClick(ByVal sender As Object, ByVal e As TileItemEventArgs) Handles tcInbound.ItemDoubleClick
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 
         Try
 
-            Dim tempItem As TileItem = CType(c.Item, TileItem)
+            Dim tile As TileItem = e.Item
             ' Assumes the tile's first element is the label number and the second is the item
             ' code. A tile with fewer elements throws and is only logged.
-            Dim labelNum As String = tempItem.Elements(0).Text
-            Dim itemCode As String = tempItem.Elements(1).Text
+            Dim labelNum As String = tile.Elements(0).Text
+            Dim itemCode As String = tile.Elements(1).Text
 
             Dim Response As CoreTicketLogResponse
             coreClient.TicketLog_GetByLabelNum(labelNum, Response)
@@ -221,7 +219,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub OnOutboundTileClick(ByVal b As Object, ByVal c As TileItemEventArgs) Handles tcOutbound.ItemClick
+    Private Sub OnOutboundTileClick(ByVal sender As Object, ByVal e As TileItemEventArgs) Handles tcOutbound.ItemClick
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 
@@ -229,9 +227,9 @@ Partial Public Class FrmMain
 
             Dim wasThere As Boolean = False
 
-            Dim tempItem As TileItem = CType(c.Item, TileItem)
-            Dim labelNum As String = tempItem.Elements(0).Text
-            Dim itemCode As String = tempItem.Elements(1).Text
+            Dim tile As TileItem = e.Item
+            Dim labelNum As String = tile.Elements(0).Text
+            Dim itemCode As String = tile.Elements(1).Text
 
             ' A queued label is matched by label number. Only the first match is handled, because
             ' of the Exit For below.
@@ -289,7 +287,7 @@ Partial Public Class FrmMain
                                                     _printerControl.SendLabelFormat(label)
 
                                                     'Change Tile Color and remove it from the printQueue 
-                                                    tempItem.AppearanceItem.Normal.BackColor = Color.DarkGreen
+                                                    tile.AppearanceItem.Normal.BackColor = Color.DarkGreen
                                                     ' On success the tile turns dark green and the label
                                                     ' leaves the queue.
                                                     PrintQueue.Remove(queuedLabel)
@@ -307,7 +305,7 @@ Partial Public Class FrmMain
                                     ' Reached only when the first UnitMaster_Insert call returns
                                     ' False. Failures at later steps other than the ticket log
                                     ' insert give no message.
-                                    BigMessageBox.Show("Failed to Insert Unit Master in db, Error: " & UMResponse.ErrMsg, 0, 48)
+                                    BigMessageBox.Show("Failed to Insert Unit Master in db, Error: " & UMResponse.ErrMsg, 0, MsgBoxStyle.Exclamation)
                                     AppLogger.LogMsg(LogLevel.Exception, "Failed to Insert Unit Master in db, Error: {0}", UMResponse.ErrMsg)
                                 End If
                             Next
@@ -366,8 +364,8 @@ Partial Public Class FrmMain
             ' ProcessScannedUnit, including empty entries.
             Dim InboundList = App.Configuration.InboundList.Split(","c).ToList()
 
-            For Each Label As String In InboundList
-                ProcessScannedUnit(Label)
+            For Each labelNum As String In InboundList
+                ProcessScannedUnit(labelNum)
             Next
 
         End If
@@ -460,7 +458,7 @@ Partial Public Class FrmMain
         Return value.Replace("^"c, "."c).Replace("~"c, "."c)
     End Function
 
-    Private Sub OnEndProdRunClick(ByVal b As Object, ByVal c As EventArgs) Handles btnEndProdRun.Click
+    Private Sub OnEndProdRunClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnEndProdRun.Click
 
         If (Not IsLicensed(GetType(FrmMain))) Then Return
 
@@ -469,12 +467,12 @@ Partial Public Class FrmMain
         _currentProductionRun.CloseDate = Date.Now()
         _currentProductionRun.Status = "Closed"
         _currentProductionRun.TimeStamp = DateTime.Now
-        Dim Response2 As CoreResponse
-        coreClient.ProductionRunMaster_Update(_currentProductionRun, Response2)
+        Dim updateResponse As CoreResponse
+        coreClient.ProductionRunMaster_Update(_currentProductionRun, updateResponse)
 
-        If (Response2.IsError) Then
+        If (updateResponse.IsError) Then
             BigMessageBox.Show("Failed to close current production run (previous: " & (App.Configuration.CurrentProductionRun + 1).ToString() & ") on selected Machine Center: " & App.Configuration.MachineID &
-                                           " Error: " & Response2.ErrMsg, "Machine Center Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                                           " Error: " & updateResponse.ErrMsg, "Machine Center Error", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
 
             Return
 

@@ -169,18 +169,18 @@ Partial Public Class FrmMain
 
    Private Sub OnOptionsClick(sender As Object, e As EventArgs) Handles mnuOptions.Click
       'Show the options form
-      Dim Shutdown As Boolean
+      Dim passwordValid As Boolean
 
       Try
 
          Dim EncrValidPassword = App.Configuration.InstalledResourceCode ' encrypted value
          ' CheckPasswordEntry returns True only for a correct password. A cancel, a wrong entry or
          ' an exception all return False and leave without opening options.
-         Shutdown = CheckPasswordEntry(EncrValidPassword)
-         If Shutdown = False Then
+         passwordValid = CheckPasswordEntry(EncrValidPassword)
+         If passwordValid = False Then
             Exit Sub
          End If
-         Using frmOptionEdit As New FrmOptions(Not Shutdown, _machineCenters)
+         Using frmOptionEdit As New FrmOptions(Not passwordValid, _machineCenters)
             ' The printer address is read before the dialog opens, so a change made in the options
             ' can be detected afterwards.
             Dim CurrentPrinterIPAddress As String = App.Configuration.Printer_IP_Address
@@ -309,7 +309,7 @@ Partial Public Class FrmMain
          End Using
       Catch ex As Exception
          ' A ping exception is shown to the operator and then treated as unreachable.
-         BigMessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+         BigMessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, 0)
       End Try
       Return False
    End Function
@@ -326,7 +326,7 @@ Partial Public Class FrmMain
             Return True
          End If
          ' The ?. lets the message show even when no response came back at all.
-         BigMessageBox.Show("" & response?.ErrMsg, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+         BigMessageBox.Show("" & response?.ErrMsg, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, 0)
       End If
       Return False
    End Function
@@ -356,13 +356,13 @@ Partial Public Class FrmMain
             Case SysState.Startup
                AppLogger.LogMsg(LogLevel.DEBUG, "", "")
                ConnectPrinter()
-               Label4.Visible = True
+               lblStartup.Visible = True
                StartBarcodeScanning()
                ConnectBarcodeRepeater()
                Me.Refresh()
             Case SysState.WaitingForProductionRun
                LoadMachineCenters()
-               Label4.Visible = False
+               lblStartup.Visible = False
                lblSummary.Visible = False
                btnStartProductionRun.Visible = True
                TabControlMain.Visible = False
