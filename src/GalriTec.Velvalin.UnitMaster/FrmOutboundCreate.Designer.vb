@@ -29,7 +29,7 @@ Partial Class FrmOutboundCreate
         Me.FieldName = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.FieldValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.teSeparation = New DevExpress.XtraEditors.TextEdit()
-        Me.oskbPassword = New RenleTro.OnScreenKeyboardButton()
+        Me.oskbSeparation = New RenleTro.OnScreenKeyboardButton()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.lblMachineCenter = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -117,16 +117,16 @@ Partial Class FrmOutboundCreate
         Me.teSeparation.Size = New System.Drawing.Size(355, 36)
         Me.teSeparation.TabIndex = 181
         '
-        'oskbPassword
+        'oskbSeparation
         '
-        Me.oskbPassword.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.oskbPassword.FocusControl = Me.teSeparation
-        Me.oskbPassword.Location = New System.Drawing.Point(507, 730)
-        Me.oskbPassword.Margin = New System.Windows.Forms.Padding(5)
-        Me.oskbPassword.Name = "oskbPassword"
-        Me.oskbPassword.Size = New System.Drawing.Size(67, 54)
-        Me.oskbPassword.TabIndex = 185
-        Me.oskbPassword.TabStop = False
+        Me.oskbSeparation.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.oskbSeparation.FocusControl = Me.teSeparation
+        Me.oskbSeparation.Location = New System.Drawing.Point(507, 730)
+        Me.oskbSeparation.Margin = New System.Windows.Forms.Padding(5)
+        Me.oskbSeparation.Name = "oskbSeparation"
+        Me.oskbSeparation.Size = New System.Drawing.Size(67, 54)
+        Me.oskbSeparation.TabIndex = 185
+        Me.oskbSeparation.TabStop = False
         '
         'Label1
         '
@@ -230,7 +230,7 @@ Partial Class FrmOutboundCreate
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.lblMachineCenter)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.oskbPassword)
+        Me.Controls.Add(Me.oskbSeparation)
         Me.Controls.Add(Me.teSeparation)
         Me.Controls.Add(Me.dgvInputs)
         Me.Controls.Add(Me.btnCreate)
@@ -249,7 +249,7 @@ Partial Class FrmOutboundCreate
     Friend WithEvents FieldName As DataGridViewTextBoxColumn
     Friend WithEvents FieldValue As DataGridViewTextBoxColumn
     Friend WithEvents teSeparation As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents oskbPassword As RenleTro.OnScreenKeyboardButton
+    Friend WithEvents oskbSeparation As RenleTro.OnScreenKeyboardButton
     Friend WithEvents Label1 As Label
     Friend WithEvents lblMachineCenter As Label
     Friend WithEvents Label2 As Label

@@ -7,7 +7,7 @@ Public Class FrmOutboundCreate
 
     Private MachineCenter As MachineCenter
     Private ParentForm As FrmMain
-    Private OpSelect As ProductionRunMaster
+    Private ProductionRun As ProductionRunMaster
     Private BoardCount As Integer
 
     ''' <summary>
@@ -24,7 +24,7 @@ Public Class FrmOutboundCreate
         InitializeComponent()
         Me.ParentForm = parent
         Me.MachineCenter = machineCenter
-        Me.OpSelect = productionRun
+        Me.ProductionRun = productionRun
         Me.BoardCount = boardCount
         lblMachineCenter.Text = machineCenter.MachineCenter
         dgvInputs.Rows.Add(machineCenter.InputQuantityUnit, "0")
@@ -112,7 +112,7 @@ Public Class FrmOutboundCreate
                 End If
 
                 Dim _labelMaterial As New RenleTro.Velvalin.Core.UnitMaster() With {
-                            .ProdRun = OpSelect.ProdRun,
+                            .ProdRun = ProductionRun.ProdRun,
                             .InboundUnit = 0,
                             .OutboundUnit = 0,
                             .UMCost = LengthsInt,

@@ -26,20 +26,20 @@ Partial Class FrmTicket
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.lblText = New System.Windows.Forms.Label()
         Me.lblTicketNum = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnClose = New System.Windows.Forms.Button()
         Me.btnEdit = New System.Windows.Forms.Button()
-        Me.XtraTabControl1 = New DevExpress.XtraTab.XtraTabControl()
-        Me.XtraTabPage2 = New DevExpress.XtraTab.XtraTabPage()
+        Me.tabTicket = New DevExpress.XtraTab.XtraTabControl()
+        Me.tbpEdit = New DevExpress.XtraTab.XtraTabPage()
         Me.dgvTicketEdit = New System.Windows.Forms.DataGridView()
-        Me.XtraTabPage1 = New DevExpress.XtraTab.XtraTabPage()
-        Me.oskbPassword = New RenleTro.OnScreenKeyboardButton()
+        Me.tbpSummary = New DevExpress.XtraTab.XtraTabPage()
+        Me.oskbTicketEdit = New RenleTro.OnScreenKeyboardButton()
         Me.FieldName = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.FieldValue = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        CType(Me.XtraTabControl1, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.XtraTabControl1.SuspendLayout()
-        Me.XtraTabPage2.SuspendLayout()
+        CType(Me.tabTicket, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.tabTicket.SuspendLayout()
+        Me.tbpEdit.SuspendLayout()
         CType(Me.dgvTicketEdit, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.XtraTabPage1.SuspendLayout()
+        Me.tbpSummary.SuspendLayout()
         Me.SuspendLayout()
         '
         'lblText
@@ -61,16 +61,16 @@ Partial Class FrmTicket
         Me.lblTicketNum.Text = "Ticket Number: T-000001"
         Me.lblTicketNum.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
-        'Button1
+        'btnClose
         '
-        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button1.Font = New System.Drawing.Font("Open Sans", 20.0!)
-        Me.Button1.Location = New System.Drawing.Point(75, 650)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(176, 83)
-        Me.Button1.TabIndex = 4
-        Me.Button1.Text = "Close"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnClose.Font = New System.Drawing.Font("Open Sans", 20.0!)
+        Me.btnClose.Location = New System.Drawing.Point(75, 650)
+        Me.btnClose.Name = "btnClose"
+        Me.btnClose.Size = New System.Drawing.Size(176, 83)
+        Me.btnClose.TabIndex = 4
+        Me.btnClose.Text = "Close"
+        Me.btnClose.UseVisualStyleBackColor = True
         '
         'btnEdit
         '
@@ -83,25 +83,25 @@ Partial Class FrmTicket
         Me.btnEdit.Text = "Edit"
         Me.btnEdit.UseVisualStyleBackColor = True
         '
-        'XtraTabControl1
+        'tabTicket
         '
-        Me.XtraTabControl1.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.XtraTabControl1.BorderStylePage = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-        Me.XtraTabControl1.Location = New System.Drawing.Point(12, 75)
-        Me.XtraTabControl1.Name = "XtraTabControl1"
-        Me.XtraTabControl1.SelectedTabPage = Me.XtraTabPage1
-        Me.XtraTabControl1.ShowTabHeader = DevExpress.Utils.DefaultBoolean.[False]
-        Me.XtraTabControl1.Size = New System.Drawing.Size(600, 554)
-        Me.XtraTabControl1.TabIndex = 6
-        Me.XtraTabControl1.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.XtraTabPage1, Me.XtraTabPage2})
+        Me.tabTicket.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.tabTicket.BorderStylePage = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
+        Me.tabTicket.Location = New System.Drawing.Point(12, 75)
+        Me.tabTicket.Name = "tabTicket"
+        Me.tabTicket.SelectedTabPage = Me.tbpSummary
+        Me.tabTicket.ShowTabHeader = DevExpress.Utils.DefaultBoolean.[False]
+        Me.tabTicket.Size = New System.Drawing.Size(600, 554)
+        Me.tabTicket.TabIndex = 6
+        Me.tabTicket.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tbpSummary, Me.tbpEdit})
         '
-        'XtraTabPage2
+        'tbpEdit
         '
-        Me.XtraTabPage2.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.XtraTabPage2.Controls.Add(Me.dgvTicketEdit)
-        Me.XtraTabPage2.Name = "XtraTabPage2"
-        Me.XtraTabPage2.Size = New System.Drawing.Size(598, 552)
-        Me.XtraTabPage2.Text = "XtraTabPage2"
+        Me.tbpEdit.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Me.tbpEdit.Controls.Add(Me.dgvTicketEdit)
+        Me.tbpEdit.Name = "tbpEdit"
+        Me.tbpEdit.Size = New System.Drawing.Size(598, 552)
+        Me.tbpEdit.Text = "XtraTabPage2"
         '
         'dgvTicketEdit
         '
@@ -125,23 +125,23 @@ Partial Class FrmTicket
         Me.dgvTicketEdit.Size = New System.Drawing.Size(445, 422)
         Me.dgvTicketEdit.TabIndex = 2
         '
-        'XtraTabPage1
+        'tbpSummary
         '
-        Me.XtraTabPage1.Controls.Add(Me.lblText)
-        Me.XtraTabPage1.Name = "XtraTabPage1"
-        Me.XtraTabPage1.Size = New System.Drawing.Size(598, 552)
-        Me.XtraTabPage1.Text = "XtraTabPage1"
+        Me.tbpSummary.Controls.Add(Me.lblText)
+        Me.tbpSummary.Name = "tbpSummary"
+        Me.tbpSummary.Size = New System.Drawing.Size(598, 552)
+        Me.tbpSummary.Text = "XtraTabPage1"
         '
-        'oskbPassword
+        'oskbTicketEdit
         '
-        Me.oskbPassword.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.oskbPassword.FocusControl = Me.dgvTicketEdit
-        Me.oskbPassword.Location = New System.Drawing.Point(494, 650)
-        Me.oskbPassword.Margin = New System.Windows.Forms.Padding(5)
-        Me.oskbPassword.Name = "oskbPassword"
-        Me.oskbPassword.Size = New System.Drawing.Size(92, 81)
-        Me.oskbPassword.TabIndex = 186
-        Me.oskbPassword.TabStop = False
+        Me.oskbTicketEdit.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.oskbTicketEdit.FocusControl = Me.dgvTicketEdit
+        Me.oskbTicketEdit.Location = New System.Drawing.Point(494, 650)
+        Me.oskbTicketEdit.Margin = New System.Windows.Forms.Padding(5)
+        Me.oskbTicketEdit.Name = "oskbTicketEdit"
+        Me.oskbTicketEdit.Size = New System.Drawing.Size(92, 81)
+        Me.oskbTicketEdit.TabIndex = 186
+        Me.oskbTicketEdit.TabStop = False
         '
         'FieldName
         '
@@ -178,31 +178,31 @@ Partial Class FrmTicket
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(624, 745)
-        Me.Controls.Add(Me.oskbPassword)
-        Me.Controls.Add(Me.XtraTabControl1)
+        Me.Controls.Add(Me.oskbTicketEdit)
+        Me.Controls.Add(Me.tabTicket)
         Me.Controls.Add(Me.btnEdit)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.lblTicketNum)
         Me.Name = "FrmTicket"
         Me.Text = "FrmTicket"
-        CType(Me.XtraTabControl1, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.XtraTabControl1.ResumeLayout(False)
-        Me.XtraTabPage2.ResumeLayout(False)
+        CType(Me.tabTicket, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.tabTicket.ResumeLayout(False)
+        Me.tbpEdit.ResumeLayout(False)
         CType(Me.dgvTicketEdit, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.XtraTabPage1.ResumeLayout(False)
+        Me.tbpSummary.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
 
     Friend WithEvents lblText As Label
     Friend WithEvents lblTicketNum As Label
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btnClose As Button
     Friend WithEvents btnEdit As Button
-    Friend WithEvents XtraTabControl1 As DevExpress.XtraTab.XtraTabControl
-    Friend WithEvents XtraTabPage1 As DevExpress.XtraTab.XtraTabPage
-    Friend WithEvents XtraTabPage2 As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tabTicket As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tbpSummary As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tbpEdit As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents dgvTicketEdit As DataGridView
-    Friend WithEvents oskbPassword As RenleTro.OnScreenKeyboardButton
+    Friend WithEvents oskbTicketEdit As RenleTro.OnScreenKeyboardButton
     Friend WithEvents FieldName As DataGridViewTextBoxColumn
     Friend WithEvents FieldValue As DataGridViewTextBoxColumn
 End Class

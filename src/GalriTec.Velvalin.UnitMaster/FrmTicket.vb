@@ -22,7 +22,7 @@ Public Class FrmTicket
         btnEdit.Visible = canEdit
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         ' Setting DialogResult closes a modally shown form and reports OK to the caller.
         DialogResult = DialogResult.OK
 
@@ -31,24 +31,22 @@ Public Class FrmTicket
     Private Sub btnEdit_Click(sender As Object, e As EventArgs) Handles btnEdit.Click
         ' The tab headers are hidden, so this button is the only way to switch between the summary
         ' and the grid. Each click alternates between entering edit mode and saving.
-        If XtraTabControl1.SelectedTabPage Is XtraTabPage1 Then
-            XtraTabControl1.SelectedTabPage = XtraTabPage2
+        If tabTicket.SelectedTabPage Is tbpSummary Then
+            tabTicket.SelectedTabPage = tbpEdit
             ' Close stays hidden while the grid is shown, so leaving edit mode always goes through
             ' Save.
-            Button1.Visible = False
+            btnClose.Visible = False
             btnEdit.Text = "Save"
-            ' Without this exit, the check below would find page two already selected and save in
+            ' Without this exit, the check below would find the edit page already selected and save in
             ' the same click.
             Exit Sub
         End If
-        If XtraTabControl1.SelectedTabPage Is XtraTabPage2 Then
+        If tabTicket.SelectedTabPage Is tbpEdit Then
             'save all values
             For Each row As DataGridViewRow In dgvTicketEdit.Rows
                 ' Only the row's position picks the field: rows 0 to 10 map in order to ItemCode
                 ' through DateField, and any row past 10 is skipped without its cell being read.
                 ' Cells(1) is the FieldValue column.
-                Dim idx = row.Index
-
                 If row.Index = 0 Then
                     If Not String.IsNullOrEmpty(row.Cells(1).Value.ToString) AndAlso row.Cells(1).Value.ToString IsNot "" Then
                         mVelvalinLabel.ItemCode = row.Cells(1).Value.ToString
@@ -129,8 +127,8 @@ Public Class FrmTicket
                     End If
                     End If
             Next
-            XtraTabControl1.SelectedTabPage = XtraTabPage1
-            Button1.Visible = True
+            tabTicket.SelectedTabPage = tbpSummary
+            btnClose.Visible = True
             btnEdit.Text = "Edit"
             ' The summary is rebuilt after a save, as the form first shows it. Its captions differ from the
             ' property names, for example "Length" for Lengths and "CntBy" for CountedBy.
@@ -154,15 +152,12 @@ Public Class FrmTicket
 
     Private Sub dgvTicketEdit_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles dgvTicketEdit.CellBeginEdit
         Dim cell As DataGridViewCell = dgvTicketEdit.Rows(e.RowIndex).Cells(e.ColumnIndex)
-        Dim val As System.String
 
         If cell.Value IsNot Nothing Then
 
             ' Every colon is stripped as soon as editing starts, so "A:B" becomes "AB" before the
             ' user types anything.
-            val = cell.Value.ToString().Replace(":", "")
-
-            cell.Value = val
+            cell.Value = cell.Value.ToString().Replace(":", "")
         End If
 
 
@@ -187,7 +182,7 @@ Public Class FrmTicket
 
     End Sub
 
-    Private Sub oskbPassword_Load(sender As Object, e As EventArgs) Handles oskbPassword.Load
+    Private Sub oskbTicketEdit_Load(sender As Object, e As EventArgs) Handles oskbTicketEdit.Load
 
     End Sub
 End Class

@@ -148,7 +148,7 @@ Public Class UnitMasterJobTests
         Assert.Equal("Walnut-4/4", ticket.mVelvalinLabel.ItemCode)
         Assert.Equal("", ticket.mVelvalinLabel.Vendor)
         Assert.StartsWith("ItemCode: Walnut-4/4" & vbNewLine & "ProductSize: 4/4", Run(Function() ticket.lblText.Text))
-        Run(Sub() ticket.Button1.PerformClick())
+        Run(Sub() ticket.btnClose.PerformClick())
         Ui.WaitUntil(Function() StandIns.PrintedLabels().Contains("^FD10002^FS^FT40,204^A0N,56,43^FH\^FDWalnut-4/4^FS"), onUiThread:=False)
 
         ClickNode("10001")
