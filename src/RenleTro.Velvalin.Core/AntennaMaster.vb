@@ -67,8 +67,7 @@ Public Class AntennaMaster
     ''' arguments must be non-Nothing. TxPower needs exact Double equality.
     ''' </summary>
     Public Shared Function Compare(am1 As AntennaMaster, am2 As AntennaMaster) As Boolean
-        Dim Rtn As Boolean
-        Rtn = (am1.StationName = am2.StationName) And
+        Return (am1.StationName = am2.StationName) And
             (am1.PortalName = am2.PortalName) And
             (am1.AntennaID = am2.AntennaID) And
             (am1.RFIDAntenna = am2.RFIDAntenna) And
@@ -77,7 +76,6 @@ Public Class AntennaMaster
             (am1.Enabled = am2.Enabled) And
             (am1.TagMgrTimeOut = am2.TagMgrTimeOut) And
             (am1.TagMgrDupTime = am2.TagMgrDupTime)
-        Return Rtn
     End Function
 
     Public Function CompareTo(AntMaster As AntennaMaster) As Boolean
