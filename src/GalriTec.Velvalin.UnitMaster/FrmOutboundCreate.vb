@@ -111,7 +111,7 @@ Public Class FrmOutboundCreate
                     Continue For
                 End If
 
-                Dim _labelMaterial As New RenleTro.Velvalin.Core.UnitMaster() With {
+                Dim outboundUnit As New RenleTro.Velvalin.Core.UnitMaster() With {
                             .ProdRun = ProductionRun.ProdRun,
                             .InboundUnit = 0,
                             .OutboundUnit = 0,
@@ -127,37 +127,37 @@ Public Class FrmOutboundCreate
                             .TimeStamp = Date.Now
                             }
 
-                Dim _label As New VelvalinLabel
+                Dim outboundLabel As New VelvalinLabel
 
-                _label.Direction = "Outbound"
-                _label.MachineCenter = MachineCenter.MachineCenter
-                _label.MachineID = App.Configuration.MachineID
+                outboundLabel.Direction = "Outbound"
+                outboundLabel.MachineCenter = MachineCenter.MachineCenter
+                outboundLabel.MachineID = App.Configuration.MachineID
 
-                _label.Type = cbType.Text
+                outboundLabel.Type = cbType.Text
 
                 ' For "Scan", width is added to both the item code and the product size.
-                If (_label.MachineCenter = "Scan") Then
-                    _label.ItemCode = ParentForm.mSpecies + "-" + ParentForm.mThickness + "-" + ParentForm.mWidth + "-" + ParentForm.mGrade
-                    _label.ProductSize = ParentForm.mThickness + "-" + ParentForm.mWidth
+                If (outboundLabel.MachineCenter = "Scan") Then
+                    outboundLabel.ItemCode = ParentForm.mSpecies + "-" + ParentForm.mThickness + "-" + ParentForm.mWidth + "-" + ParentForm.mGrade
+                    outboundLabel.ProductSize = ParentForm.mThickness + "-" + ParentForm.mWidth
                 Else
-                    _label.ItemCode = ParentForm.mSpecies + "-" + ParentForm.mThickness + "-" + ParentForm.mGrade
-                    _label.ProductSize = ParentForm.mThickness
+                    outboundLabel.ItemCode = ParentForm.mSpecies + "-" + ParentForm.mThickness + "-" + ParentForm.mGrade
+                    outboundLabel.ProductSize = ParentForm.mThickness
                 End If
 
-                _label.BF = LengthsInt
-                _label.Lengths = LengthsInt
-                _label.Vendor = ParentForm.mVendor
-                _label.WorkCenter = ParentForm.mWorkCenter
-                _label.CountedBy = ParentForm.mCountedBy
-                _label.DateField = Date.Now.ToString("MM/dd/yyyy")
+                outboundLabel.BF = LengthsInt
+                outboundLabel.Lengths = LengthsInt
+                outboundLabel.Vendor = ParentForm.mVendor
+                outboundLabel.WorkCenter = ParentForm.mWorkCenter
+                outboundLabel.CountedBy = ParentForm.mCountedBy
+                outboundLabel.DateField = Date.Now.ToString("MM/dd/yyyy")
 
-                If _label.Direction = "Inbound" Then
-                    _label.LabelNum = ParentForm.CurrentLabelNum.ToString("000")
-                ElseIf _label.Direction = "Outbound" Then
-                    _label.LabelNum = ParentForm.CurrentLabelNum.ToString("000")
+                If outboundLabel.Direction = "Inbound" Then
+                    outboundLabel.LabelNum = ParentForm.CurrentLabelNum.ToString("000")
+                ElseIf outboundLabel.Direction = "Outbound" Then
+                    outboundLabel.LabelNum = ParentForm.CurrentLabelNum.ToString("000")
                 End If
 
-                ParentForm.AddOutboundTile((LengthsInt.ToString & "-" & MachineCenter.OutputQuantityUnit), _labelMaterial, _label)
+                ParentForm.AddOutboundTile((LengthsInt.ToString & "-" & MachineCenter.OutputQuantityUnit), outboundUnit, outboundLabel)
             Next
 
             ' The totals are updated once, after every piece has been added. The full input is
