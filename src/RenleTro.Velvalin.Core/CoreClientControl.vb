@@ -20,6 +20,9 @@ Public Class CoreClientControl
     Private _client As CoreClient
     Private _authToken As String
     Private _worker As Thread
+    Private ReadOnly _lock As New Object()
+    Private _connecting As Boolean
+    Private _shutDown As Boolean
 
     Public Sub New(endpointConfigurationName As String, activationKey As String)
         _endpointConfigurationName = endpointConfigurationName
@@ -31,6 +34,7 @@ Public Class CoreClientControl
     ''' AuthenticationChanged with the response, or Nothing when none came back.
     ''' </summary>
     Public Sub Start()
+        _connecting = True
         _worker = New Thread(AddressOf Connect) With {.IsBackground = True, .Name = "CoreClientControl"}
         _worker.Start()
     End Sub
@@ -48,6 +52,12 @@ Public Class CoreClientControl
             CloseClient(0)
             RaiseEvent ConnectionStatusChanged(Me, False)
         End Try
+        Dim closeNow As Boolean
+        SyncLock _lock
+            _connecting = False
+            closeNow = _shutDown
+        End SyncLock
+        If closeNow Then CloseClient(0)
         RaiseEvent AuthenticationChanged(Me, auth)
     End Sub
 
@@ -56,10 +66,16 @@ Public Class CoreClientControl
     End Sub
 
     ''' <summary>
-    ''' Waits up to ms for the worker, logs the station off and closes the client.
+    ''' Waits up to ms for the worker, logs the station off and closes the client. A client still
+    ''' opening is closed by the worker once its connect ends: closed while it opens, Mono leaves
+    ''' its connection open, and the service stops taking sessions once ten are left so.
     ''' </summary>
     Public Sub ShutdownWithWait(ms As Integer)
         If _worker IsNot Nothing Then _worker.Join(Math.Max(ms, 0))
+        SyncLock _lock
+            _shutDown = True
+            If _connecting Then Return
+        End SyncLock
         CloseClient(ms)
     End Sub
 

@@ -70,6 +70,18 @@ Public Class CoreTests
     End Sub
 
     <Fact>
+    Public Sub ClientsShutDownWhileTheyOpenLeaveNoSessionOpen()
+        For i = 1 To 12
+            Dim control As New CoreClientControl("VelvalinCore", CoreHost.Key)
+            control.Start()
+            control.Shutdown()
+        Next
+        Dim auth As CoreAuthResponse = Nothing
+        CoreHost.Connect(CoreHost.Key, auth).Shutdown()
+        Assert.False(auth.IsError)
+    End Sub
+
+    <Fact>
     Public Sub ATokenEndedByStationLogOffIsRefused()
         Dim client As New CoreClient(New InstanceContext(New CoreCallbackHandler()), "VelvalinCore")
         Dim token = client.AuthenticateStation(CoreHost.Key).AuthToken
